@@ -1,0 +1,305 @@
+Imports System.Configuration
+Imports System.Data
+Imports System.Data.SqlClient
+
+''' <summary>
+''' Data access against the SQL Server database named by the "Lamsname" connection string, and
+''' against dBase files in the folder given by the DBFPath app setting. Each call opens its own
+''' connection and stores it in m_DBCon, replacing the previous one.
+''' </summary>
+Public Class DBClass_LAMS
+#Region "Variables"
+    Private m_ConString As String
+    Public m_DBCon As SqlClient.SqlConnection
+    Public m_OutputString As String
+#End Region
+#Region "Insert,Update & Delete using normal Query"
+    ''' <summary>
+    ''' Runs a statement that returns no rows. Returns True on success and False on any error raised
+    ''' inside the Try.
+    ''' </summary>
+    Public Function SetData(ByVal m_Query As String) As Boolean
+        ' This read sits outside the Try, so a missing "Lamsname" entry raises to the caller
+        ' instead of returning False.
+        m_ConString = System.Configuration.ConfigurationManager.ConnectionStrings("Lamsname").ToString
+        Try
+            'Creating Connection
+            m_DBCon = New SqlConnection(m_ConString)
+            'Opening Connection
+            m_DBCon.Open()
+            'Creating SQL Command
+            Dim _SQLCmd As SqlClient.SqlCommand
+            'Initializing SQL Command
+            _SQLCmd = New SqlClient.SqlCommand(m_Query, m_DBCon)
+            'Executing the Non-Query
+            _SQLCmd.ExecuteNonQuery()
+            'Clearing command from the memory
+            _SQLCmd.Dispose()
+            'Closing Connection
+            m_DBCon.Close()
+            Return True
+        Catch ex As Exception
+            Return False
+        Finally
+            'Close Database Conection
+            m_DBCon.Close()
+        End Try
+    End Function
+#End Region
+#Region "Executing normal Query and getting Data as SqlDatareader"
+    ''' <summary>
+    ''' Returns an open reader. The caller must close it, which also closes the connection. Returns
+    ''' Nothing if opening or executing fails.
+    ''' </summary>
+    Public Function GetData(ByVal m_Query As String) As SqlClient.SqlDataReader
+        m_ConString = System.Configuration.ConfigurationManager.ConnectionStrings("Lamsname").ToString
+        Try
+            Dim m_DataReader As SqlClient.SqlDataReader
+            'Creating Connection
+            m_DBCon = New SqlConnection(m_ConString)
+            'Opening Connection
+            m_DBCon.Open()
+            'Creating SQL Command
+            Dim _SQLCmd As SqlClient.SqlCommand
+            'Initializing SQL Command
+            _SQLCmd = New SqlClient.SqlCommand(m_Query, m_DBCon)
+            'Executing the Query, the connection closes with the reader
+            m_DataReader = _SQLCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            'returnings the Data
+            Return m_DataReader
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+#End Region
+#Region "Executing normal Query and getting Data as DataTable"
+    ''' <summary>
+    ''' Returns the filled table, or shows the error in a message box and returns Nothing.
+    ''' </summary>
+    Public Function GetDataTable(ByVal m_Query As String) As DataTable
+        m_ConString = System.Configuration.ConfigurationManager.ConnectionStrings("Lamsname").ToString
+        Try
+            Dim m_DataTable As DataTable
+            'creating connection
+            m_DBCon = New SqlConnection(m_ConString)
+            'opening connection
+            m_DBCon.Open()
+            Dim m_SQLCommand As New SqlCommand(m_Query, m_DBCon)
+            Dim m_SQLDataAdp As New SqlDataAdapter(m_SQLCommand)
+            m_DataTable = New DataTable
+            m_SQLDataAdp.Fill(m_DataTable)
+            'closing connetion
+            m_DBCon.Close()
+            'return Datatable
+            Return m_DataTable
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Return Nothing
+        Finally
+            'closing connetion
+            m_DBCon.Close()
+        End Try
+    End Function
+#End Region
+#Region "Executing Stored Procedures"
+    ''' <summary>
+    ''' Each row of m_InArray is one parameter: column 0 is the name, 2 the size, 3 the value and 4
+    ''' the direction. The returned string is the value of the parameter in the last row, so the
+    ''' output parameter must come last.
+    ''' </summary>
+    Public Function Execute_SQLProcedure(ByVal m_SPName As String, ByVal m_InArray(,) As String) As String
+        Dim m_Parameter As String
+        Dim m_Type As String
+        Dim m_Size As Integer
+        Dim m_Value As String
+        Dim m_Direction As String
+
+        Dim m_ResultParameter As String = ""
+        m_ConString = System.Configuration.ConfigurationManager.ConnectionStrings("Lamsname").ToString
+        Try
+            'Creating Connection
+            m_DBCon = New SqlConnection(m_ConString)
+            'Opening connection
+            m_DBCon.Open()
+            'Declaring sqlcommand
+            Dim _SQLCmd As SqlClient.SqlCommand
+            'Intializing sqlcommand
+            _SQLCmd = New SqlClient.SqlCommand(m_SPName, m_DBCon)
+            'Specifying the command type as stored procedure
+            _SQLCmd.CommandType = CommandType.StoredProcedure
+            'Looping throug input array
+            For i As Int32 = 0 To UBound(m_InArray)
+                'Storing parameter
+                m_ResultParameter = m_InArray(i, 0).ToString
+                'Storing the values from the array to the parameters and values described
+                m_Parameter = m_InArray(i, 0)
+                m_Type = m_InArray(i, 1)
+                ' The size text is converted to Integer here, so non-numeric text fails the whole
+                ' call.
+                m_Size = m_InArray(i, 2)
+                m_Value = m_InArray(i, 3)
+                m_Direction = m_InArray(i, 4)
+                _SQLCmd.Parameters.AddWithValue(m_Parameter, m_Value)
+                _SQLCmd.Parameters(m_Parameter).Size = m_Size
+                ' The direction must be the enum's number as text, for example "1" Input, "2"
+                ' Output, "3" InputOutput or "6" ReturnValue. A name such as "Output" does not
+                ' convert.
+                _SQLCmd.Parameters(m_Parameter).Direction = CType(m_Direction, ParameterDirection)
+            Next
+
+            'Creating sqlreader
+            Dim _SQLReader As SqlClient.SqlDataReader
+            'Executing and storing value in sqlreader
+            _SQLReader = _SQLCmd.ExecuteReader()
+            'Closing the reader so that output parameters are filled
+            _SQLReader.Close()
+            'Storing output value
+            m_OutputString = _SQLCmd.Parameters(m_ResultParameter).Value
+            'closing database connection
+            m_DBCon.Close()
+            Return m_OutputString
+
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Return Nothing
+        End Try
+    End Function
+#End Region
+#Region "Forming Parameters"
+    ''' <summary>
+    ''' Builds one parameter for GetResultset.
+    ''' </summary>
+    Public Function Param(ByVal name As String, ByVal Type As String, ByVal value As String, ByVal direction As String) As System.Data.SqlClient.SqlParameter
+        ' here we r creating a sqlparameter object and the type of parameter should a sql data type
+        ' specifying the parameter direction
+        Dim objsqlparam As New System.Data.SqlClient.SqlParameter
+        ' Only the exact text "output" gives InputOutput, so the value is still sent in. Any other
+        ' text gives Input.
+        If direction = "output" Then
+            objsqlparam.Direction = Data.ParameterDirection.InputOutput
+        Else
+            objsqlparam.Direction = Data.ParameterDirection.Input
+        End If
+
+        ' chekcing for data type
+        ' for strings the size is the length of the value, or 1 for an empty value
+        If Type = "int" Then
+            objsqlparam.SqlDbType = Data.SqlDbType.Int
+        ElseIf Type = "string" Then
+            objsqlparam.SqlDbType = Data.SqlDbType.VarChar
+            ' Because the size follows the input, an output string can come back no longer than
+            ' the value sent. For example, "abc" gives size 3.
+            If Len(value) = 0 Then
+                objsqlparam.Size = 1
+            Else
+                objsqlparam.Size = Len(value)
+            End If
+        ElseIf Type = "date" Then
+            objsqlparam.SqlDbType = Data.SqlDbType.DateTime
+        End If
+        ' If Type is not "int", "string" or "date", SqlDbType is never set and is inferred from
+        ' the String value.
+        objsqlparam.ParameterName = name
+        ' The value is passed as a String even for int and date, and the provider converts it when
+        ' the command runs.
+        objsqlparam.Value = value
+        Return objsqlparam
+    End Function
+#End Region
+#Region "Getting Data"
+    ''' <summary>
+    ''' Runs a stored procedure and returns its first result set. Nothing here catches errors, so
+    ''' they reach the caller. params may be Nothing.
+    ''' </summary>
+    Public Function GetResultset(ByVal spname As String, _
+                   ByVal params() As Data.SqlClient.SqlParameter) As DataTable
+        Dim da As SqlClient.SqlDataAdapter
+        Dim param As Data.SqlClient.SqlParameter
+        Dim m_command As SqlClient.SqlCommand
+        Dim m_dataset As DataTable
+        m_dataset = New DataTable
+        m_ConString = System.Configuration.ConfigurationManager.ConnectionStrings("Lamsname").ToString
+        m_command = New SqlClient.SqlCommand
+        If Not params Is Nothing Then
+            For Each param In params
+                ' A SqlParameter can belong to only one command, so pass newly built parameters on
+                ' each call.
+                m_command.Parameters.Add(param)
+            Next
+        End If
+        m_command.CommandText = spname
+        m_command.CommandType = CommandType.StoredProcedure
+        m_DBCon = New SqlConnection(m_ConString)
+        m_DBCon.Open()
+        m_command.Connection = m_DBCon
+
+
+        da = New SqlClient.SqlDataAdapter()
+        da.SelectCommand = m_command
+        da.Fill(m_dataset)
+        da = Nothing
+        m_command = Nothing
+        m_DBCon.Close()
+        Return m_dataset
+    End Function
+#End Region
+#Region "Creating DBF"
+    ''' <summary>
+    ''' Copies Dummy.DBF to &lt;name&gt;.DBF only when that file does not exist yet, so an existing
+    ''' file is kept. DBFPath is joined without a separator and must end with one: "...\DBF\" and
+    ''' "E01" give "...\DBF\E01.DBF".
+    ''' </summary>
+    Public Sub CreateDBF(ByVal m_DBF As String)
+        Dim m_dbfPath As String
+        m_dbfPath = System.Configuration.ConfigurationManager.AppSettings("DBFPath")
+        If Dir((m_dbfPath) & m_DBF & ".DBF") = "" Then
+            FileSystem.FileCopy(m_dbfPath & "Dummy.DBF", m_dbfPath & m_DBF & ".DBF")
+        End If
+    End Sub
+#End Region
+#Region "Getting data in dbf"
+    Public Function GetDataInDBF(ByVal m_empcode As String, ByVal m_TimeMin As Int32) As Boolean
+        Dim strsql As String
+        Dim m_dbfPath As String
+        m_dbfPath = System.Configuration.ConfigurationManager.AppSettings("DBFPath")
+        ' With Jet and dBase IV, the data source is the folder and each .DBF file in it is a
+        ' table, so "dummy" refers to Dummy.DBF.
+        Dim Access_DBConnection As New Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" + "Data Source=" & m_dbfPath & ";" + "Extended Properties=dBase IV")
+        Access_DBConnection.Open()
+        strsql = "Select * from dummy where TKTNO=? and TMMN=?"
+        Dim accessCommand As New Data.OleDb.OleDbCommand(strsql, Access_DBConnection)
+        ' OLE DB parameters bind by position to the ? marks, not by name, so this order must match
+        ' the query. A Nothing code is sent as an empty string.
+        accessCommand.Parameters.AddWithValue("@TKTNO", If(m_empcode, ""))
+        accessCommand.Parameters.AddWithValue("@TMMN", m_TimeMin)
+        Dim m_DataReader As Data.OleDb.OleDbDataReader
+
+        m_DataReader = accessCommand.ExecuteReader(CommandBehavior.SequentialAccess)
+        ' True when at least one row matches both the code and the minute value.
+        If m_DataReader.HasRows Then
+            Return True
+        Else
+            Return False
+        End If
+    End Function
+#End Region
+#Region "Executing SQL for DBF"
+    ''' <summary>
+    ''' Runs any statement against the DBF folder. Returns True whenever it finishes, and errors
+    ''' reach the caller.
+    ''' </summary>
+    Public Function SetDataInDBF(ByVal m_sql As String) As Boolean
+        Dim m_dbfPath As String
+        m_dbfPath = System.Configuration.ConfigurationManager.AppSettings("DBFPath")
+        Dim Access_DBConnection As New Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" + "Data Source=" & m_dbfPath & ";" + "Extended Properties=dBase IV")
+        Access_DBConnection.Open()
+        Dim accessCommand As New Data.OleDb.OleDbCommand(m_sql, Access_DBConnection)
+
+
+        accessCommand.ExecuteNonQuery()
+        Access_DBConnection.Close()
+
+        Return True
+    End Function
+#End Region
+End Class
