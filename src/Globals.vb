@@ -2,7 +2,7 @@
 ''' Values shared by the screens: the user the login let in, the rights and locations it read for
 ''' that user, the store paths, and the state that one reader job hands to the next.
 ''' </summary>
-Module Globals
+Public Module Globals
     Public g_UserName As String = ""
     Public g_UserId As Integer
     ' Parenthesised list of the user's location ids, e.g. (1,2), pasted after "in".
