@@ -6,14 +6,14 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 home="${SMARTFP_HOME:-$HOME/.smartfp}"
-mkdir -p "$home/data" "$home/readers" "$home/mail"
+mkdir -p "$home/data" "$home/readers"
 dotnet build stubs/SqlServer/SqlServer.vbproj -nologo -v q >/dev/null
 dotnet build src/SmartFPNet.vbproj -nologo -v q >/dev/null
 server="stubs/SqlServer/bin/Debug/net48/SqlServer.exe"
 [ -f "$home/data/SmartFP.db" ] || mono "$server" load "$home/data" SmartFP src/Database/SmartFP.sql
 [ -f "$home/data/LAMS.db" ] || mono "$server" load "$home/data" LAMS stubs/LAMS.sql
 mono "$server" serve 14330 "$home/data" & sql=$!
-python3 -m aiosmtpd -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox "$home/mail" & smtp=$!
+/usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox "$home/mail" & smtp=$!
 trap 'kill $sql $smtp 2>/dev/null' EXIT
 until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; do sleep 0.2; done
 export SMARTFP_READERS="${SMARTFP_READERS:-$home/readers}" LANG=en_GB.UTF-8 MONO_IOMAP=all
