@@ -1553,7 +1553,7 @@ Public Class AutoMail
                 Dim EmailId As String = dRow("EMail")
                 Dim EmailCcId As String = ""
 
-                sSql = "Exec Lams_Sch_Automail_Fullday_halfday_absent_misspunch_ToRecommend '" & SqlValue(Empid) & "'"
+                sSql = "Exec LMS_Sch_Automail_MissPunch_FullDay_HalfdayAbsent_ToEmployee '" & SqlValue(Empid) & "'"
                 dtReport = DB_LAMS.GetDataTable(sSql)
 
                 If dtReport.Rows.Count > 0 Then

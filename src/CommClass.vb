@@ -144,14 +144,11 @@ Public Class CommClass
     End Function
     ''' <summary>
     ''' Runs the three settings in order, IP first, and each shows its own message box. The function
-    ''' returns False whatever the outcomes, so the result cannot tell callers whether anything
-    ''' succeeded.
+    ''' returns True only when all three succeeded.
     ''' </summary>
     Function SetDevice_IP_GateWay_SubNetMask(ByVal m_ReaderNo As Integer, ByVal m_ReaderIP As String, ByVal m_ReaderGateWay As String, ByVal m_ReaderSubNetMask As String) As Boolean
-        SetDeviceIP(m_ReaderNo, m_ReaderIP)
-        SetDeviceGateWay(m_ReaderNo, m_ReaderGateWay)
-        SetDeviceSubNetMask(m_ReaderNo, m_ReaderSubNetMask)
-        SetDevice_IP_GateWay_SubNetMask = False
+        ' And (not AndAlso) runs all three even when one fails.
+        SetDevice_IP_GateWay_SubNetMask = SetDeviceIP(m_ReaderNo, m_ReaderIP) And SetDeviceGateWay(m_ReaderNo, m_ReaderGateWay) And SetDeviceSubNetMask(m_ReaderNo, m_ReaderSubNetMask)
     End Function
 
     ''' <summary>
@@ -206,7 +203,7 @@ Public Class CommClass
                         Exit While
                     End If
                     m_Month = m_Month.ToString("0#")
-                    If m_ReaderInOut = "B" Then
+                    If Left(m_ReaderInOut, 1) = "B" Then
                         ' Readers set to "B" take the direction from each punch: in/out mode 0 is
                         ' stored as "I" and any other mode as "O". Other readers stamp every punch
                         ' with the first letter of their own setting.
@@ -285,6 +282,8 @@ Public Class CommClass
             LineItem = New System.Windows.Forms.ListViewItem
             g_ReaderCount = 0
             m_TFT = AZKEM.IsTFTMachine(m_ReaderNo)
+            ' No face is read here, so none left from an earlier face download may be stored.
+            m_TFTTmpdata = "" : m_FaceTmpLength = 0
 
             ' Users with an empty enroll number are skipped and not counted. DoEvents keeps the
             ' window responsive during long reads.
@@ -599,6 +598,13 @@ LoopForward3:
         End Try
     End Sub
     ''' <summary>
+    ''' Sets the enabled flag of one user on the connected reader; True when the reader took it.
+    ''' </summary>
+    Function EnableUser(ByVal m_ReaderNo As Integer, ByVal m_EnrollNo As String, ByVal m_Enable As Boolean) As Boolean
+        EnableUser = AZKEM.SSR_EnableUser(m_ReaderNo, m_EnrollNo, m_Enable)
+        AZKEM.RefreshData(m_ReaderNo)
+    End Function
+    ''' <summary>
     ''' Clears administrators on the reader. With m_DBDelete, it deletes this reader's rows with
     ''' Privilege 2. Exceptions are ignored.
     ''' </summary>
@@ -801,6 +807,8 @@ EnableReader:
             LineItem = New System.Windows.Forms.ListViewItem
             g_ReaderCount = 0
             m_TFT = AZKEM.IsTFTMachine(m_ReaderNo)
+            ' No face is read here, so none left from an earlier face download may be stored.
+            m_TFTTmpdata = "" : m_FaceTmpLength = 0
 
             m_TFTEnrollNumber = m_EnrollNo
 

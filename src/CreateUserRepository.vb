@@ -19,6 +19,7 @@ Public Class CreateUserRepository
         If m_DT.Rows.Count <> 0 Then
             If m_NewRec Then
                 MsgBox("UserName already Exists", MsgBoxStyle.Information)
+                ObjCreateUser.ReturnValue = False
                 Exit Sub
             Else
                 m_sql = "update FPUserManagement set Pword='" & m_Password & "' where UserName='" & m_UserName & "'"

@@ -203,6 +203,7 @@ Public Class FrmDataCollection
                             Lvitm.SubItems.Add("Partial Download")
                         End If
                     End If
+                    ReaderObj.DisconnectReader()
                 Else
                     Lvitm.SubItems.Add("0")
                     Lvitm.SubItems.Add("0")

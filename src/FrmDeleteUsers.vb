@@ -105,8 +105,28 @@ Public Class FrmDeleteUsers
       LVStatus.TopItem.Selected = True
     Next
   End Sub
+  ''' <summary>
+  ''' Ticks the listed users whose EnrollNo matches a cell in column A of the picked workbook's first
+  ''' sheet, exactly as Find does.
+  ''' </summary>
   Private Sub BtnXLS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnXLS.Click
-
+    Dim i, r As Integer
+    OFD.FileName = ""
+    OFD.Filter = "Excel Workbook (*.xlsx)|*.xlsx"
+    If OFD.ShowDialog() <> DialogResult.OK Then Exit Sub
+    Try
+      Using xlPackage As New ExcelPackage(New IO.FileInfo(OFD.FileName))
+        Dim ws As ExcelWorksheet = xlPackage.Workbook.Worksheets(1)
+        If ws.Dimension Is Nothing Then Exit Sub
+        For r = 1 To ws.Dimension.End.Row
+          For i = 0 To LVStatus.Items.Count - 1
+            If LVStatus.Items(i).Text = ws.Cells(r, 1).Text Then LVStatus.Items(i).Checked = True
+          Next
+        Next
+      End Using
+    Catch ex As Exception
+      MsgBox(ex.Message)
+    End Try
   End Sub
   ''' <summary>
   ''' Each checked user row is deleted on every checked reader that connects. The row's own ReaderId

@@ -150,8 +150,37 @@ Public Class FrmDeviceStatus
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Writes the users the database holds for the checked readers, one row per stored finger, to
+    ''' an .xlsx workbook the user names. Face is 1 when a face template is stored.
+    ''' </summary>
     Private Sub BtnEnrollReport_Click(sender As Object, e As EventArgs) Handles BtnEnrollReport.Click
-
+        m_once = False
+        m_ReaderSel = ""
+        For i = 0 To LV.Items.Count - 1
+            If LV.Items.Item(i).Checked Then
+                m_ReaderSel = m_ReaderSel & "'" & LV.Items.Item(i).Text & "',"
+                m_once = True
+            End If
+        Next
+        If m_once = False Then
+            MsgBox("Select atleast one Reader", vbCritical)
+            Exit Sub
+        End If
+        Dim SFD As New SaveFileDialog
+        SFD.Filter = "Excel Workbook (*.xlsx)|*.xlsx"
+        If SFD.ShowDialog() <> DialogResult.OK Then Exit Sub
+        Try
+            m_sql = "Select a.EnrollNo,a.[Name],b.ReaderNo as Reader,a.FingerNumber as Finger,a.CardNumber as Card,case when isnull(a.FaceTemplate,'')<>'' then 1 else 0 end as Face from FingerprintTemplates a,Readers b where a.readerid=b.readerid and b.ReaderId in (" & Mid(m_ReaderSel, 1, Len(m_ReaderSel) - 1) & ") order by a.EnrollNo,b.ReaderNo,a.FingerNumber"
+            m_DT = DBObj.GetDataTable(m_sql)
+            Using xlPackage As New OfficeOpenXml.ExcelPackage
+                xlPackage.Workbook.Worksheets.Add("Enrollment").Cells(1, 1).LoadFromDataTable(m_DT, True)
+                xlPackage.SaveAs(New IO.FileInfo(SFD.FileName))
+            End Using
+            MsgBox("Saved the Enrollment Report", MsgBoxStyle.Information)
+        Catch ex As Exception
+            MsgBox("Unable to Save the Enrollment Report: " & ex.Message, MsgBoxStyle.Critical)
+        End Try
     End Sub
 
     ''' <summary>

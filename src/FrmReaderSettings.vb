@@ -102,13 +102,13 @@ Public Class FrmReaderSettings
         If g_input = "" Then Exit Sub
         m_Pos = InStr(g_input, "G")
         m_Pos1 = InStr(g_input, "S")
-        m_ip = Mid(g_input, 1, m_Pos - 1)
+        Dim m_NewIP As String = Mid(g_input, 1, m_Pos - 1)
         m_Gateway = Mid(g_input, m_Pos + 1, m_Pos1 - m_Pos - 1)
         m_Subnetmask = Mid(g_input, m_Pos1 + 1)
         Me.Cursor = Cursors.WaitCursor
         ' Connects on the address still shown in the grid, before the new settings are sent.
         If ReaderObj.ConnectReader(m_ReaderNo, m_ip, True) Then
-            If ReaderObj.SetDevice_IP_GateWay_SubNetMask(m_ReaderNo, m_ip, m_Gateway, m_Subnetmask) Then
+            If ReaderObj.SetDevice_IP_GateWay_SubNetMask(m_ReaderNo, m_NewIP, m_Gateway, m_Subnetmask) Then
                 ' Reloads from the database, so the grid shows the stored IP, not the one just
                 ' sent.
                 LVShow()

@@ -27,6 +27,7 @@ Public Class LocationRepository
         If m_DT.Rows.Count <> 0 Then
             If m_NewRec Then
                 MsgBox("Location already exists", MsgBoxStyle.Critical)
+                ObjLocation.ReturnValue = False
                 Exit Sub
             Else
                 m_sql = "update Location set Location='" & Replace(ObjLocation.Location, "'", "''") & "' where locid='" & ObjLocation.Locid & "'"

@@ -42,6 +42,7 @@ Public Class ReadersRepository
         If m_DT.Rows.Count <> 0 Then
             If m_NewRec Then
                 MsgBox("Reader No already exists", MsgBoxStyle.Information)
+                ObjReaders.ReturnValue = False
                 Exit Sub
             Else
                 m_sql = "update Readers set ReaderNo='" & ObjReaders.ReaderNo & "',IPAddress='" & m_ReaderIP & "',InOut='" & m_InOut & "',Area='" & m_Area & "',LocId=" & m_LocId & ",RFID=" & IIf(ObjReaders.RFID = True, 1, 0) & ",VerifyStyle=" & ObjReaders.VerifyStyle & " where ReaderId=" & ObjReaders.ReaderId & ""

@@ -142,6 +142,7 @@ Public Class FrmCreateUser
         End If
         CreateUserObj.Locid = m_Locid
         CreateUserRepObj.AddUser(CreateUserObj, TxtUserName.Enabled)
+        If Not CreateUserObj.ReturnValue Then MsgBox("Could not Save the Values", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly) : Exit Sub
 
         For I = 0 To TV.Nodes.Count - 1
             If TV.Nodes(I).Checked Then
@@ -192,7 +193,7 @@ Public Class FrmCreateUser
         TxtPassword.Text = CreateUserObj.Password
         TxtConfirmPassword.Text = TxtPassword.Text
         For I = 0 To LVLoc.Items.Count - 1
-            If InStr(CreateUserObj.Locid, LVLoc.Items(I).Text) Then
+            If InStr("," & CreateUserObj.Locid, "," & LVLoc.Items(I).Text & ",") Then
                 LVLoc.Items(I).Checked = True
             End If
         Next
