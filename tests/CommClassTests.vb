@@ -19,7 +19,7 @@ Public Class CommClassTests
         Env.WriteReader("127.0.0.3", "tft=1", "option ~ZKFPVersion=10")
         Dim comm As New CommClass
         Assert.True(comm.ConnectReader(41, "127.0.0.2", False))
-        comm.DataCollection(41, 41, "127.0.0.2", "Gate", "B", True, 2)
+        comm.DataCollection(41, 41, "127.0.0.2", "Gate", "BOTH", True, 2)
         Dim punches As DataTable = DB.GetDataTable("select InOut from PunchData where EmpCode='1001' and ReaderId=41 order by PunchTime")
         Assert.Equal({"I", "O"}, punches.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("InOut"))))
         Assert.DoesNotContain("log|", Env.ReadReader("127.0.0.2"))
