@@ -213,8 +213,9 @@ Public Class FrmUploadUsers
                             If m_DT.Rows.Count <> 0 Then
                                 m_DR = m_DT.Rows(0)
                                 ' Name & "" turns a null Name into "", Val a null or empty
-                                ' FPPassword into 0, and a null FaceTemplate is also sent as "". The RFID flag comes from the target reader's
-                                ' row, not from the source reader.
+                                ' FPPassword into 0, and a null FaceTemplate is also sent as "".
+                                ' The RFID flag comes from the target reader's row, not from the
+                                ' source reader.
                                 ReaderObj.Upload_Users(m_ReaderNo, m_DR("EnrollNo"), IIf(m_DR("Name") & "" = "", "", m_DR("Name")), m_DR("FingerNumber"), m_DR("Privilege"), m_DR("Features"), Val(m_DR("FPPassword") & ""), m_DR("CardNumber"), 0, IIf(LVUpload.Items(s).SubItems(6).Text = "True", True, False), m_DR("VerifyStyle"), IIf(IsDBNull(m_DR("FaceTemplate")), "", m_DR("FaceTemplate")), m_DR("FaceDataLength"))
                                 ' Success means at least one template was handed to at least one
                                 ' connected reader. Upload_Users' own result is not used here.
