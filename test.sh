@@ -14,4 +14,4 @@ runner="$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')/xunit.ru
 export LANG=en_GB.UTF-8 MONO_IOMAP=all
 display=""
 [ -n "${DISPLAY:-}" ] || display="xvfb-run -a"
-$display mono "$runner" tests/bin/Debug/net48/SmartFPNet.Tests.dll -noshadow -parallel none
+$display timeout 1200 mono "$runner" tests/bin/Debug/net48/SmartFPNet.Tests.dll -noshadow -parallel none

@@ -80,12 +80,14 @@ End Class
 ''' <summary>
 ''' Answers the message boxes the code under test shows, with their first button (OK or Yes), and
 ''' keeps their texts. Other modal forms go to Answer. It works while the code runs a modal loop on
-''' the thread that made it.
+''' the thread that made it. The modal forms it answered are disposed with it, while GDI+ still
+''' serves them.
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
     Public ReadOnly Shown As New List(Of String)
     Public Answer As Action(Of Form)
+    Private ReadOnly Answered As New HashSet(Of Form)
     Private WithEvents Ticker As New Timer With {.Interval = 100}
 
     Public Sub New()
@@ -98,6 +100,7 @@ Public Class Dialogs
                 Shown.Add(CStr(Field(f, "msgbox_text")))
                 CType(Field(f, "buttons"), Button())(0).PerformClick()
             ElseIf f.Modal AndAlso Answer IsNot Nothing Then
+                Answered.Add(f)
                 Answer(f)
             End If
         Next
@@ -109,5 +112,8 @@ Public Class Dialogs
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Ticker.Stop()
+        For Each f As Form In Answered
+            f.Dispose()
+        Next
     End Sub
 End Class

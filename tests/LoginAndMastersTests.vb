@@ -1,0 +1,241 @@
+Imports System.Reflection
+Imports SmartFPNet
+
+''' <summary>
+''' The start and its login, Create User, the Location, Readers, FTP and SMTP screens, and Reader
+''' Settings > IP, each driven through its form against the SQL and readers' stand-ins.
+''' </summary>
+<Collection("stand-ins")>
+Public Class LoginAndMastersTests
+    Private ReadOnly Env As StandIns
+    Private ReadOnly DB As New DBClass
+    Private Shared ReadOnly Menus() As String = {"mnuMaster", "mnuOperations", "mnuView", "mnuCreateUser", "mnuLocation", "mnuReaders",
+        "mnulogStorePath", "mnuFTPSettings", "mnuSMTPSettings", "mnuReaderSettings", "mnuDataCollection", "mnuDownloadUser",
+        "mnuUploadUser", "mnuDeleteUser", "mnuDeleteAdminAll", "mnuEnableUsers", "mnuViewDeviceStatus"}
+
+    Public Sub New(ByVal env As StandIns)
+        Me.Env = env
+    End Sub
+
+    <Fact>
+    Public Sub TheStartRefusesAWrongPasswordAndOpensEveryMenuToAdmin()
+        Using d As New Dialogs
+            Dim main As MDIParent1 = Start(d, "admin", "wrong", "admin", "admin")
+            ' The second answer reached the same login, so the refused one left it open.
+            Assert.Equal({"Invalid User Name or Password"}, d.Shown)
+            Assert.Equal("admin", g_UserName)
+            For Each menu As String In Menus
+                Assert.True(CBool(Ctl(main, menu).Enabled), menu)
+            Next
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AUserMadeInCreateUserSeesOnlyItsMenusAndLocations()
+        Dim locs() As Integer = {AddLocation("T1A"), AddLocation("T1B")}
+        AddLocation("T1C")
+        Using d As New Dialogs
+            Dim users As New FrmCreateUser
+            users.Show()
+            AddUser(users, "t1clerk", locs, "Masters/Location", "Operations/ReaderSettings")
+            users.Close()
+            Dim main As MDIParent1 = Start(d, "t1clerk", "pw")
+            Assert.Equal({"Saved the Values"}, d.Shown)
+            Assert.Equal("(" & locs(0) & "," & locs(1) & ")", g_LocId)
+            For Each menu As String In Menus
+                Assert.True({"mnuMaster", "mnuLocation", "mnuOperations", "mnuReaderSettings"}.Contains(menu) = CBool(Ctl(main, menu).Enabled), menu)
+            Next
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateUserKeepsAnExistingUsersRightsAndTicksOnlyItsOwnLocations()
+        ' One id is the start of the other, as 1 is of 12.
+        DB.SetData("insert into Location(Locid,Loccode,Location,readerType) values (1901,'T1E','T1 East','S')")
+        DB.SetData("insert into Location(Locid,Loccode,Location,readerType) values (19012,'T1F','T1 Far','S')")
+        Using d As New Dialogs
+            Dim users As New FrmCreateUser
+            users.Show()
+            AddUser(users, "t1keeper", {19012}, "Masters/Location")
+            AddUser(users, "t1keeper", {19012}, "Operations/ReaderSettings")
+            Assert.Equal({"Saved the Values", "UserName already Exists", "Could not Save the Values"}, d.Shown)
+
+            Ctl(users, "ButCancel").PerformClick()
+            Dim list As ListView = Ctl(users, "LV")
+            list.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "t1keeper").Selected = True
+            Ctl(users, "ButEdit").PerformClick()
+            Dim locs As ListView = Ctl(users, "LVLoc")
+            Assert.Equal({"19012"}, locs.Items.Cast(Of ListViewItem).Where(Function(i) i.Checked).Select(Function(i) i.Text))
+            Dim tree As TreeView = Ctl(users, "TV")
+            Assert.True(tree.Nodes("Masters").Checked And tree.Nodes("Masters").Nodes("Location").Checked)
+            Assert.False(tree.Nodes("Operations").Checked Or tree.Nodes("Operations").Nodes("ReaderSettings").Checked)
+            users.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ALocationIsAddedOnce()
+        Using d As New Dialogs
+            Dim locations As New FrmLocation
+            AddTwice(locations, "TxtLoccode", "T1L", "TxtLocation", "T1 Lobby")
+            Assert.Equal({"Saved the Values", "Location already exists", "Could not Save the Values"}, d.Shown)
+            Assert.Equal(1, DB.GetDataTable("select * from Location where Loccode='T1L'").Rows.Count)
+            Dim list As ListView = Ctl(locations, "LV")
+            Assert.Single(list.Items.Cast(Of ListViewItem).Where(Function(i) i.SubItems(1).Text = "T1L"))
+            locations.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AReaderIsAddedOnce()
+        Dim loc As Integer = AddLocation("T1R")
+        g_LocId = "(" & loc & ")"
+        Using d As New Dialogs
+            Dim readers As New FrmReaders
+            AddTwice(readers, "TxtReaderNo", "101", "TxtIPAddress", "127.0.1.10", "TxtArea", "Gate")
+            Assert.Equal({"Saved the Values", "Reader No already exists", "Could not Save the Values"}, d.Shown)
+            Dim rows As DataTable = DB.GetDataTable("select * from Readers where ReaderNo=101")
+            Assert.Equal(1, rows.Rows.Count)
+            Assert.Equal({"127.0.1.10", CStr(loc)}, {CStr(rows.Rows(0)("IPAddress")), CStr(rows.Rows(0)("LocId"))})
+            Dim list As ListView = Ctl(readers, "LV")
+            Assert.Equal("101", list.Items.Cast(Of ListViewItem).Single().SubItems(1).Text)
+            readers.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FTPAndSMTPSettingsAreSavedAndShownAgain()
+        DB.SetData("delete from FTPSettings")
+        DB.SetData("delete from SMTPSettings")
+        Using d As New Dialogs
+            Assert.Equal({"ftp://127.0.0.1/", "t1ftp", "secret", "logs"},
+                         SaveAndReopen(Of FrmFTPSettings)("TxtURL", "ftp://127.0.0.1/", "TxtFTPUser", "t1ftp", "TxtFTPPassword", "secret", "TxtFTPFolder", "logs"))
+            Assert.Equal({"127.0.0.1", "t1@x.test", "t1mail", "secret"},
+                         SaveAndReopen(Of FrmSMTPSettings)("TxtSMTPServer", "127.0.0.1", "TxtFromEmail", "t1@x.test", "TxtUserName", "t1mail", "TxtPassword", "secret"))
+            Assert.Equal({"URL cannot be blank", "Saved the Values", "SMTP Server cannot be blank", "Saved the Values"}, d.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReaderSettingsSendsANewAddressOverTheOldOne()
+        Dim loc As Integer = AddLocation("T1S")
+        g_LocId = "(" & loc & ")"
+        DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId,RFID,VerifyStyle) values (102,'127.0.1.1','I','Gate'," & loc & ",0,128)")
+        Env.WriteReader("127.0.1.1", "tft=1")
+        Env.WriteReader("127.0.1.3", "tft=1")
+        Using d As New Dialogs
+            Dim newIP As String = "127.0.1.2"
+            d.Answer = Sub(f)
+                           Ctl(f, "TxtIP").Text = newIP
+                           Ctl(f, "TxtGateway").Text = "127.0.1.254"
+                           Ctl(f, "TxtSubnetMask").Text = "255.255.255.0"
+                           Ctl(f, "ButOK").PerformClick()
+                       End Sub
+            Dim settings As New FrmReaderSettings
+            settings.Show()
+            Dim list As ListView = Ctl(settings, "LV")
+            list.Items(0).Checked = True
+            Ctl(settings, "ButIP").PerformClick()
+            Assert.False(File.Exists(Path.Combine(Env.ReadersDir, "127.0.1.1.txt")))
+            Assert.Contains("option NetMask=255.255.255.0", Env.ReadReader("127.0.1.2"))
+            Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102").Rows(0)(0)))
+            Assert.Equal("127.0.1.2", list.Items(0).SubItems(1).Text)
+
+            ' A reader already answers on 127.0.1.3, so the change is refused and the grid, not
+            ' reloaded, keeps its tick.
+            newIP = "127.0.1.3"
+            list.Items(0).Checked = True
+            Ctl(settings, "ButIP").PerformClick()
+            Assert.Contains("Unable to Set Reader IP", d.Shown)
+            Assert.True(list.Items(0).Checked)
+            Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102").Rows(0)(0)))
+            settings.Close()
+        End Using
+    End Sub
+
+    ''' <summary>A control or menu item of a form, by its designer name.</summary>
+    Private Shared Function Ctl(ByVal f As Form, ByVal name As String) As Object
+        Return f.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    ''' <summary>
+    ''' Shows the main window as the start does; its login is answered with each name and password
+    ''' in turn (and left alone while its own message box is up).
+    ''' </summary>
+    Private Shared Function Start(ByVal d As Dialogs, ByVal ParamArray logins() As String) As MDIParent1
+        Dim n As Integer
+        Dim busy As Boolean
+        d.Answer = Sub(f)
+                       If busy OrElse n = logins.Length Then Return
+                       busy = True
+                       Ctl(f, "TxtUserName").Text = logins(n)
+                       Ctl(f, "TxtPassword").Text = logins(n + 1)
+                       n += 2
+                       ' Clicked after the tick, so that its message box can be answered.
+                       f.BeginInvoke(Sub()
+                                         Ctl(f, "ButOK").PerformClick()
+                                         busy = False
+                                     End Sub)
+                   End Sub
+        Dim main As New MDIParent1
+        main.Show()
+        Return main
+    End Function
+
+    ''' <summary>Adds a user with password "pw", the given locations and rights ("Menu/SubMenu") ticked.</summary>
+    Private Shared Sub AddUser(ByVal users As FrmCreateUser, ByVal name As String, ByVal locIds() As Integer, ByVal ParamArray rights() As String)
+        Ctl(users, "ButAdd").PerformClick()
+        Ctl(users, "TxtUserName").Text = name
+        Ctl(users, "TxtPassword").Text = "pw"
+        Ctl(users, "TxtConfirmPassword").Text = "pw"
+        Dim locs As ListView = Ctl(users, "LVLoc")
+        For Each item As ListViewItem In locs.Items
+            item.Checked = locIds.Contains(CInt(item.Text))
+        Next
+        Dim tree As TreeView = Ctl(users, "TV")
+        For Each right As String In rights
+            tree.Nodes(right.Split("/"c)(0)).Checked = True
+            tree.Nodes(right.Split("/"c)(0)).Nodes(right.Split("/"c)(1)).Checked = True
+        Next
+        Ctl(users, "ButSave").PerformClick()
+    End Sub
+
+    ''' <summary>Shows a master screen and adds the same record twice: Add, the boxes (name, text, ...), Save.</summary>
+    Private Shared Sub AddTwice(ByVal form As Form, ByVal ParamArray boxes() As String)
+        form.Show()
+        For i As Integer = 1 To 2
+            Ctl(form, "ButAdd").PerformClick()
+            For b As Integer = 0 To boxes.Length - 1 Step 2
+                Ctl(form, boxes(b)).Text = boxes(b + 1)
+            Next
+            Ctl(form, "ButSave").PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Saves a settings screen blank, then with the boxes (name, text, ...) filled, and returns what
+    ''' those boxes show when the screen is opened again.
+    ''' </summary>
+    Private Shared Function SaveAndReopen(Of T As {Form, New})(ByVal ParamArray boxes() As String) As String()
+        Dim f As New T
+        f.Show()
+        Ctl(f, "ButSave").PerformClick()
+        For b As Integer = 0 To boxes.Length - 1 Step 2
+            Ctl(f, boxes(b)).Text = boxes(b + 1)
+        Next
+        Ctl(f, "ButSave").PerformClick()
+        f.Close()
+        f = New T
+        f.Show()
+        SaveAndReopen = Enumerable.Range(0, boxes.Length \ 2).Select(Function(b) CStr(Ctl(f, boxes(2 * b)).Text)).ToArray()
+        f.Close()
+    End Function
+
+    ''' <summary>Adds a location straight to the database; returns its Locid.</summary>
+    Private Function AddLocation(ByVal code As String) As Integer
+        DB.SetData("insert into Location(Loccode,Location,readerType) values ('" & code & "','" & code & " Gate','S')")
+        Return CInt(DB.GetDataTable("select Locid from Location where Loccode='" & code & "'").Rows(0)(0))
+    End Function
+End Class
