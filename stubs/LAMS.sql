@@ -85,29 +85,25 @@ BEGIN
     ORDER BY e.empcode
 END
 GO
--- Monthly overtime: over the 30 days before today, employees with overtime (work hours beyond 9 on a day, summed), with their total work hours.
-CREATE PROCEDURE LAMS_Sch_Automail_Overtime_Monthly_ToAdmin @locid int
+-- Overtime over a period: over the @days days before today, employees with overtime (work hours beyond 9 on a day, summed), with their total work hours. The monthly and quarterly reports take 30 and 90 days.
+CREATE PROCEDURE Overtime_ToAdmin_Days @locid int, @days int
 AS
 BEGIN
-    SELECT DATEADD(day, -30, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.empcode AS Empcode, e.Name, e.Department, SUM(a.WorkHrs) AS WorkHrs, SUM(CASE WHEN a.WorkHrs > 9 THEN a.WorkHrs - 9 ELSE 0 END) AS Overtime
+    SELECT DATEADD(day, 0 - @days, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.empcode AS Empcode, e.Name, e.Department, SUM(a.WorkHrs) AS WorkHrs, SUM(CASE WHEN a.WorkHrs > 9 THEN a.WorkHrs - 9 ELSE 0 END) AS Overtime
     FROM employee e INNER JOIN Attendance a ON a.empid = e.empid
-    WHERE e.locid = @locid AND DATEDIFF(day, a.AttDate, GETDATE()) >= 1 AND DATEDIFF(day, a.AttDate, GETDATE()) <= 30
+    WHERE e.locid = @locid AND DATEDIFF(day, a.AttDate, GETDATE()) >= 1 AND DATEDIFF(day, a.AttDate, GETDATE()) <= @days
     GROUP BY e.empid, e.empcode, e.Name, e.Department
     HAVING SUM(CASE WHEN a.WorkHrs > 9 THEN a.WorkHrs - 9 ELSE 0 END) > 0
     ORDER BY e.empcode
 END
 GO
--- Quarterly overtime: over the 90 days before today, employees with overtime (work hours beyond 9 on a day, summed), with their total work hours.
+CREATE PROCEDURE LAMS_Sch_Automail_Overtime_Monthly_ToAdmin @locid int
+AS
+EXEC Overtime_ToAdmin_Days @locid, 30
+GO
 CREATE PROCEDURE LMS_Sch_Automail_Overtime_Quarterly_ToAdmin @locid int
 AS
-BEGIN
-    SELECT DATEADD(day, -90, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.empcode AS Empcode, e.Name, e.Department, SUM(a.WorkHrs) AS WorkHrs, SUM(CASE WHEN a.WorkHrs > 9 THEN a.WorkHrs - 9 ELSE 0 END) AS Overtime
-    FROM employee e INNER JOIN Attendance a ON a.empid = e.empid
-    WHERE e.locid = @locid AND DATEDIFF(day, a.AttDate, GETDATE()) >= 1 AND DATEDIFF(day, a.AttDate, GETDATE()) <= 90
-    GROUP BY e.empid, e.empcode, e.Name, e.Department
-    HAVING SUM(CASE WHEN a.WorkHrs > 9 THEN a.WorkHrs - 9 ELSE 0 END) > 0
-    ORDER BY e.empcode
-END
+EXEC Overtime_ToAdmin_Days @locid, 90
 GO
 -- Shiftwise head count: the previous day's present employees of the location counted per shift, male, female and in total.
 CREATE PROCEDURE LAMS_Sch_Automail_Shiftwise_HeadCount @locid int

@@ -201,41 +201,29 @@ BEGIN
     ORDER BY e.EmpCode
 END
 GO
--- Weekly overtime to the contractor: each day of the 7 before today on which an employee of the contractor had more than 9 hours from the first punch to the last (in and out times carry the day).
+-- Overtime to the contractor over a period: each of the @days days before today on which an employee of the contractor had more than 9 hours from the first punch to the last (in and out times carry the day). The weekly, monthly and quarterly reports take 7, 30 and 90 days.
+CREATE PROCEDURE Overtime_ToContractor_Days @contid int, @days int
+AS
+BEGIN
+    SELECT DATEADD(day, 0 - @days, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.EmpCode AS Empcode, e.Name, e.Department, c.Contractor,
+        CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Intime AS Intime, CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Outtime AS Outtime, e.Shiftcode, ROUND(DATEDIFF(minute, d.Intime, d.Outtime) / 60.0, 2) AS WorkHrs
+    FROM Employee e INNER JOIN Contractor c ON c.Contid = e.Contid
+    INNER JOIN (SELECT EmpCode, PunchDate, MIN(PunchTime) AS Intime, MAX(PunchTime) AS Outtime FROM PunchData WHERE DATEDIFF(day, PunchDate, GETDATE()) BETWEEN 1 AND @days GROUP BY EmpCode, PunchDate) d ON d.EmpCode = e.EmpCode
+    WHERE e.Contid = @contid AND DATEDIFF(minute, d.Intime, d.Outtime) > 540
+    ORDER BY e.EmpCode, d.PunchDate
+END
+GO
 CREATE PROCEDURE Sch_Automail_Overtime_ToContractor_Weekly @contid int
 AS
-BEGIN
-    SELECT DATEADD(day, -7, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.EmpCode AS Empcode, e.Name, e.Department, c.Contractor,
-        CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Intime AS Intime, CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Outtime AS Outtime, e.Shiftcode, ROUND(DATEDIFF(minute, d.Intime, d.Outtime) / 60.0, 2) AS WorkHrs
-    FROM Employee e INNER JOIN Contractor c ON c.Contid = e.Contid
-    INNER JOIN (SELECT EmpCode, PunchDate, MIN(PunchTime) AS Intime, MAX(PunchTime) AS Outtime FROM PunchData WHERE DATEDIFF(day, PunchDate, GETDATE()) BETWEEN 1 AND 7 GROUP BY EmpCode, PunchDate) d ON d.EmpCode = e.EmpCode
-    WHERE e.Contid = @contid AND DATEDIFF(minute, d.Intime, d.Outtime) > 540
-    ORDER BY e.EmpCode, d.PunchDate
-END
+EXEC Overtime_ToContractor_Days @contid, 7
 GO
--- Monthly overtime to the contractor: each day of the 30 before today on which an employee of the contractor had more than 9 hours from the first punch to the last (in and out times carry the day).
 CREATE PROCEDURE Sch_Automail_Overtime_ToContractor_Monthly @contid int
 AS
-BEGIN
-    SELECT DATEADD(day, -30, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.EmpCode AS Empcode, e.Name, e.Department, c.Contractor,
-        CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Intime AS Intime, CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Outtime AS Outtime, e.Shiftcode, ROUND(DATEDIFF(minute, d.Intime, d.Outtime) / 60.0, 2) AS WorkHrs
-    FROM Employee e INNER JOIN Contractor c ON c.Contid = e.Contid
-    INNER JOIN (SELECT EmpCode, PunchDate, MIN(PunchTime) AS Intime, MAX(PunchTime) AS Outtime FROM PunchData WHERE DATEDIFF(day, PunchDate, GETDATE()) BETWEEN 1 AND 30 GROUP BY EmpCode, PunchDate) d ON d.EmpCode = e.EmpCode
-    WHERE e.Contid = @contid AND DATEDIFF(minute, d.Intime, d.Outtime) > 540
-    ORDER BY e.EmpCode, d.PunchDate
-END
+EXEC Overtime_ToContractor_Days @contid, 30
 GO
--- Quarterly overtime to the contractor: each day of the 90 before today on which an employee of the contractor had more than 9 hours from the first punch to the last (in and out times carry the day).
 CREATE PROCEDURE Sch_Automail_Overtime_ToContractor_Quarterly @contid int
 AS
-BEGIN
-    SELECT DATEADD(day, -90, CONVERT(date, GETDATE())) AS FromDate, DATEADD(day, -1, CONVERT(date, GETDATE())) AS ToDate, e.EmpCode AS Empcode, e.Name, e.Department, c.Contractor,
-        CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Intime AS Intime, CONVERT(varchar(11), d.PunchDate, 106) + ' ' + d.Outtime AS Outtime, e.Shiftcode, ROUND(DATEDIFF(minute, d.Intime, d.Outtime) / 60.0, 2) AS WorkHrs
-    FROM Employee e INNER JOIN Contractor c ON c.Contid = e.Contid
-    INNER JOIN (SELECT EmpCode, PunchDate, MIN(PunchTime) AS Intime, MAX(PunchTime) AS Outtime FROM PunchData WHERE DATEDIFF(day, PunchDate, GETDATE()) BETWEEN 1 AND 90 GROUP BY EmpCode, PunchDate) d ON d.EmpCode = e.EmpCode
-    WHERE e.Contid = @contid AND DATEDIFF(minute, d.Intime, d.Outtime) > 540
-    ORDER BY e.EmpCode, d.PunchDate
-END
+EXEC Overtime_ToContractor_Days @contid, 90
 GO
 -- Shiftwise head count: today's employees of the location with a punch, counted per shift, male, female and in total.
 CREATE PROCEDURE Sch_Automail_Shiftwise_HeadCount @locid int
