@@ -7,8 +7,8 @@ set -euo pipefail
 cd "$(dirname "$0")"
 home="${SMARTFP_HOME:-$HOME/.smartfp}"
 mkdir -p "$home/data" "$home/readers"
-dotnet build stubs/SqlServer/SqlServer.vbproj -nologo -v q >/dev/null
-dotnet build src/SmartFPNet.vbproj -nologo -v q >/dev/null
+dotnet build stubs/SqlServer/SqlServer.vbproj -nologo -v q
+dotnet build src/SmartFPNet.vbproj -nologo -v q
 server="stubs/SqlServer/bin/Debug/net48/SqlServer.exe"
 [ -f "$home/data/SmartFP.db" ] || mono "$server" load "$home/data" SmartFP src/Database/SmartFP.sql
 [ -f "$home/data/LAMS.db" ] || mono "$server" load "$home/data" LAMS stubs/LAMS.sql
