@@ -121,7 +121,7 @@ Public Class FrmReaders
         End If
         TxtArea.Text = ReaderObj.Area
         ChkRFID.Checked = ReaderObj.RFID
-        CboLocation.SelectedValue = ReaderObj.LocId
+        CboLocation.SelectedValue = CInt(ReaderObj.LocId)
         CboVerifyMode.SelectedValue = ReaderObj.VerifyStyle
     End Sub
 

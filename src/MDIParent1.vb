@@ -113,6 +113,7 @@ Public Class MDIParent1
         ' ShowDialog is modal, so the lines after it run only once the login dialog has closed,
         ' and g_UserName and g_UserId are read as the login left them.
         FrmLogin.ShowDialog()
+        FrmLogin.Dispose()
         Me.Text = Me.Text & Space(20) & "Version : " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build & Space(40) & "User Name : " & g_UserName
 
         m_sql = "Select * from FPUserManagement where UserId=" & g_UserId & ""

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports SmartFPNet
 
 ''' <summary>
-''' The start and its login, Create User, the Location, Readers, FTP and SMTP screens, and Reader
+''' The start and its login, Create User, the Location, Readers, Logs Store Path, FTP and SMTP screens, and Reader
 ''' Settings > IP, each driven through its form against the SQL and readers' stand-ins.
 ''' </summary>
 <Collection("stand-ins")>
@@ -102,6 +102,36 @@ Public Class LoginAndMastersTests
             Dim list As ListView = Ctl(readers, "LV")
             Assert.Equal("101", list.Items.Cast(Of ListViewItem).Single().SubItems(1).Text)
             readers.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AReaderEditIsStoredWithItsLocationKept()
+        ' The reader's location is the second in the list, so a box left on the first is caught.
+        Dim locs() As Integer = {AddLocation("T1V1"), AddLocation("T1V2")}
+        g_LocId = "(" & locs(0) & "," & locs(1) & ")"
+        DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId,RFID,VerifyStyle) values (103,'127.0.1.4','I','Gate'," & locs(1) & ",0,128)")
+        Using d As New Dialogs
+            Dim readers As New FrmReaders
+            readers.Show()
+            Dim list As ListView = Ctl(readers, "LV")
+            list.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "103").Selected = True
+            Ctl(readers, "ButEdit").PerformClick()
+            Ctl(readers, "TxtArea").Text = "Dock"
+            Ctl(readers, "ButSave").PerformClick()
+            Assert.Equal({"Saved the Values"}, d.Shown)
+            Dim row As DataRow = DB.GetDataTable("select * from Readers where ReaderNo=103").Rows.Cast(Of DataRow).Single()
+            Assert.Equal({"Dock", CStr(locs(1))}, {CStr(row("Area")), CStr(row("LocId"))})
+            readers.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LogsStorePathRefusesABlankPathAndShowsWhatWasSaved()
+        DB.SetData("update LogsStorePath set AttLogsPath='',DailyLogsPath=''")
+        Using d As New Dialogs
+            Assert.Equal({"/srv/att", "/srv/daily"}, SaveAndReopen(Of FrmStorePath)("TxtAttlogsPath", "/srv/att", "TxtDailyLogsPath", "/srv/daily"))
+            Assert.Equal({"Attendance Logs Path cannot be blank", "Saved the Values"}, d.Shown)
         End Using
     End Sub
 
