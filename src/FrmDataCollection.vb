@@ -44,15 +44,17 @@ Public Class FrmDataCollection
                 Lvitm.Text = m_DR.Item("ReaderId")
                 Lvitm.SubItems.Add(m_DR.Item("ReaderNo").ToString())
                 Lvitm.SubItems.Add(m_DR.Item("IPAddress").ToString())
-                ' Only I, O and B add a cell here. The download handlers read cells by position,
-                ' with 1 as ReaderNo, 2 as IP, 3 as In/Out and 4 as Area, so keep this column
-                ' order.
+                ' I, O and B show as IN, OUT and BOTH; any other value shows as stored. The
+                ' download handlers read cells by position, with 1 as ReaderNo, 2 as IP, 3 as
+                ' In/Out and 4 as Area, so keep this column order.
                 If m_DR.Item("InOut").ToString = "I" Then
                     Lvitm.SubItems.Add("IN")
                 ElseIf m_DR.Item("InOut").ToString = "O" Then
                     Lvitm.SubItems.Add("OUT")
                 ElseIf m_DR.Item("InOut").ToString = "B" Then
                     Lvitm.SubItems.Add("BOTH")
+                Else
+                    Lvitm.SubItems.Add(m_DR.Item("InOut").ToString)
                 End If
                 Lvitm.SubItems.Add(m_DR.Item("Area").ToString())
                 Lvitm.SubItems.Add(m_DR.Item("Location").ToString())

@@ -49,6 +49,8 @@ Public Class FrmDeleteAdminAll
                     lvi.SubItems.Add("OUT")
                 ElseIf m_DR("InOut").ToString = "B" Then
                     lvi.SubItems.Add("BOTH")
+                Else
+                    lvi.SubItems.Add(m_DR("InOut").ToString)
                 End If
                 lvi.SubItems.Add(m_DR("Area").ToString)
                 lvi.SubItems.Add(m_DR("Location").ToString)
@@ -139,6 +141,7 @@ Public Class FrmDeleteAdminAll
             MsgBox("Select atleast one Reader", MsgBoxStyle.Critical, Title:=Nothing)
             Exit Sub
         End If
+        g_TaskComplete = False
         Me.Cursor = Cursors.WaitCursor
         If True Then
             For i As Integer = 0 To LV.Items.Count - 1
@@ -148,12 +151,13 @@ Public Class FrmDeleteAdminAll
                     m_IP = LV.Items.Item(i).SubItems(2).Text
                     If ReaderObj.ConnectReader(CInt(m_ReaderNo), m_IP, True) = True Then
                         ReaderObj.DeleteAll_Users(m_ReaderId, CInt(m_ReaderNo), ChkDeleteDB.Checked)
+                        g_TaskComplete = True
                         ReaderObj.DisconnectReader()
                     End If
                 End If
             Next
             Me.Cursor = Cursors.Default
-            MsgBox("Deleted All Users.", MsgBoxStyle.Information, Title:=Nothing)
+            MsgBox(IIf(g_TaskComplete = True, "Deleted All Users.", "Unable to Delete All Users."), CType(IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical), MsgBoxStyle), Title:=Nothing)
         End If
 
     End Sub

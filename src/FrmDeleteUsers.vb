@@ -34,14 +34,16 @@ Public Class FrmDeleteUsers
         LVitem.Text = m_DR.Item("ReaderId")
         LVitem.SubItems.Add(m_DR.Item("ReaderNo").ToString)
         LVitem.SubItems.Add(m_DR.Item("IPAddress").ToString)
-        ' An InOut value other than I, O or B adds no subitem, so Area and Location shift one
-        ' column left for that row.
+        ' An InOut value other than I, O or B shows as stored, so Area and Location keep their
+        ' columns.
         If m_DR.Item("InOut").ToString = "I" Then
           LVitem.SubItems.Add("IN")
         ElseIf m_DR.Item("InOut").ToString = "O" Then
           LVitem.SubItems.Add("OUT")
         ElseIf m_DR.Item("InOut").ToString = "B" Then
           LVitem.SubItems.Add("BOTH")
+        Else
+          LVitem.SubItems.Add(m_DR.Item("InOut").ToString)
         End If
         LVitem.SubItems.Add(m_DR.Item("Area").ToString)
         LVitem.SubItems.Add(m_DR.Item("Location").ToString)
@@ -151,36 +153,42 @@ Public Class FrmDeleteUsers
     Next
     If m_once = False Then MsgBox("Select atleast one Reader", MsgBoxStyle.Critical) : Exit Sub
     Me.Cursor = Cursors.WaitCursor
-    For j = 0 To LV.Items.Count - 1
-      If LV.Items(j).Checked = True Then
-        ' Column order matters: item text is ReaderId, SubItems(1) is ReaderNo and SubItems(2) is
-        ' the IP, as built in LVShow.
-        m_ReaderId = LV.Items(j).Text
-        m_ReaderNo = LV.Items(j).SubItems(1).Text
-        m_IP = LV.Items(j).SubItems(2).Text
-        ' A reader that fails to connect is skipped without a message. DisconnectReader runs only
-        ' after a successful connect.
-        If ReaderObj.ConnectReader(m_ReaderNo, m_IP, True) Then
-          For i = 0 To LVStatus.Items.Count - 1
-            If LVStatus.Items(i).Checked Then
-              ' SubItems(3) is FingerNo and SubItems(2) is ReaderId. CInt throws if either cell is
-              ' blank or not numeric.
-              m_sql = "Select * from FingerPrintTemplates where EnrollNo='" & Replace(LVStatus.Items(i).Text, "'", "''") & "' and FingerNumber=" & CInt(LVStatus.Items(i).SubItems(3).Text) & " and ReaderId=" & CInt(LVStatus.Items(i).SubItems(2).Text) & ""
-              m_DT = DBObj.GetDataTable(m_sql)
-              If m_DT.Rows.Count <> 0 Then
-                m_DR = m_DT.Rows(0)
-                ' The outcome of Delete_Users is not read. g_TaskComplete turns True once any call
-                ' is made, so "Deleted Users." means at least one matching row was sent.
-                ReaderObj.Delete_Users(m_ReaderId, m_ReaderNo, m_DR.Item("EnrollNo"), ChkDeleteDB.Checked, CInt(LVStatus.Items(i).SubItems(3).Text))
-                g_TaskComplete = True
-              End If
-            End If
-          Next
-          ReaderObj.DisconnectReader()
+    Try
+      For j = 0 To LV.Items.Count - 1
+        If LV.Items(j).Checked = True Then
+          ' Column order matters: item text is ReaderId, SubItems(1) is ReaderNo and SubItems(2) is
+          ' the IP, as built in LVShow.
+          m_ReaderId = LV.Items(j).Text
+          m_ReaderNo = LV.Items(j).SubItems(1).Text
+          m_IP = LV.Items(j).SubItems(2).Text
+          ' A reader that fails to connect is skipped without a message. DisconnectReader runs only
+          ' after a successful connect.
+          If ReaderObj.ConnectReader(m_ReaderNo, m_IP, True) Then
+            Try
+              For i = 0 To LVStatus.Items.Count - 1
+                If LVStatus.Items(i).Checked Then
+                  ' SubItems(3) is FingerNo and SubItems(2) is ReaderId. CInt throws if either cell is
+                  ' blank or not numeric.
+                  m_sql = "Select * from FingerPrintTemplates where EnrollNo='" & Replace(LVStatus.Items(i).Text, "'", "''") & "' and FingerNumber=" & CInt(LVStatus.Items(i).SubItems(3).Text) & " and ReaderId=" & CInt(LVStatus.Items(i).SubItems(2).Text) & ""
+                  m_DT = DBObj.GetDataTable(m_sql)
+                  If m_DT.Rows.Count <> 0 Then
+                    m_DR = m_DT.Rows(0)
+                    ' The outcome of Delete_Users is not read. g_TaskComplete turns True once any call
+                    ' is made, so "Deleted Users." means at least one matching row was sent.
+                    ReaderObj.Delete_Users(m_ReaderId, m_ReaderNo, m_DR.Item("EnrollNo"), ChkDeleteDB.Checked, CInt(LVStatus.Items(i).SubItems(3).Text))
+                    g_TaskComplete = True
+                  End If
+                End If
+              Next
+            Finally
+              ReaderObj.DisconnectReader()
+            End Try
+          End If
         End If
-      End If
-    Next
-    Me.Cursor = Cursors.Default
+      Next
+    Finally
+      Me.Cursor = Cursors.Default
+    End Try
     MsgBox(IIf(g_TaskComplete = True, "Deleted Users.", "Unable to Delete"), IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical))
   End Sub
   Private Sub ButExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButExit.Click

@@ -49,6 +49,8 @@ Public Class FrmDownloadUsers
                     Lvitems.SubItems.Add("OUT")
                 ElseIf m_DR("InOut").ToString = "B" Then
                     Lvitems.SubItems.Add("BOTH")
+                Else
+                    Lvitems.SubItems.Add(m_DR("InOut").ToString)
                 End If
                 Lvitems.SubItems.Add(m_DR("Area").ToString)
                 Lvitems.SubItems.Add(m_DR("Location").ToString)

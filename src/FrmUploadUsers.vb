@@ -59,6 +59,8 @@ Public Class FrmUploadUsers
                     itmX.SubItems.Add("OUT")
                 ElseIf m_DR("InOut").ToString = "B" Then
                     itmX.SubItems.Add("BOTH")
+                Else
+                    itmX.SubItems.Add(m_DR("InOut").ToString)
                 End If
                 itmX.SubItems.Add(m_DR("Area").ToString)
                 itmX.SubItems.Add(m_DR("Location").ToString)
@@ -195,39 +197,45 @@ Public Class FrmUploadUsers
         g_TaskComplete = False
         Me.Cursor = Cursors.WaitCursor
 
-        For s As Integer = 0 To LVUpload.Items.Count - 1
-            If LVUpload.Items(s).Checked = True Then
-                m_ReaderId = LVUpload.Items(s).Text
-                m_ReaderNo = LVUpload.Items(s).SubItems(1).Text
-                m_ip = LVUpload.Items(s).SubItems(2).Text
-                ' A reader that fails to connect is skipped without a message. Disconnect is only
-                ' called after a successful connect.
-                If ReaderObj.ConnectReader(m_ReaderNo, m_ip, True) Then  'Connect the R/W
-                    For t As Integer = 0 To LVUsers.Items.Count - 1
-                        If LVUsers.Items(t).Checked = True Then
-                            ' Each user row is one template row, found again by EnrollNo,
-                            ' FingerNumber (column 3) and ReaderId (column 2). Changing the column
-                            ' order above breaks this lookup. Only the first matching row is sent.
-                            m_sql = "Select * from FingerPrintTemplates where EnrollNo='" & Replace(LVUsers.Items(t).Text, "'", "''") & "' and FingerNumber=" & LVUsers.Items(t).SubItems(3).Text & " and ReaderId=" & LVUsers.Items(t).SubItems(2).Text & ""
-                            m_DT = DBObj.GetDataTable(m_sql)
-                            If m_DT.Rows.Count <> 0 Then
-                                m_DR = m_DT.Rows(0)
-                                ' Name & "" turns a null Name into "", Val a null or empty
-                                ' FPPassword into 0, and a null FaceTemplate is also sent as "".
-                                ' The RFID flag comes from the target reader's row, not from the
-                                ' source reader.
-                                ReaderObj.Upload_Users(m_ReaderNo, m_DR("EnrollNo"), IIf(m_DR("Name") & "" = "", "", m_DR("Name")), m_DR("FingerNumber"), m_DR("Privilege"), m_DR("Features"), Val(m_DR("FPPassword") & ""), m_DR("CardNumber"), 0, IIf(LVUpload.Items(s).SubItems(6).Text = "True", True, False), m_DR("VerifyStyle"), IIf(IsDBNull(m_DR("FaceTemplate")), "", m_DR("FaceTemplate")), m_DR("FaceDataLength"))
-                                ' Success means at least one template was handed to at least one
-                                ' connected reader. Upload_Users' own result is not used here.
-                                g_TaskComplete = True
-                            End If
-                        End If
-                    Next
-                    ReaderObj.DisconnectReader()
+        Try
+            For s As Integer = 0 To LVUpload.Items.Count - 1
+                If LVUpload.Items(s).Checked = True Then
+                    m_ReaderId = LVUpload.Items(s).Text
+                    m_ReaderNo = LVUpload.Items(s).SubItems(1).Text
+                    m_ip = LVUpload.Items(s).SubItems(2).Text
+                    ' A reader that fails to connect is skipped without a message. Disconnect is only
+                    ' called after a successful connect.
+                    If ReaderObj.ConnectReader(m_ReaderNo, m_ip, True) Then  'Connect the R/W
+                        Try
+                            For t As Integer = 0 To LVUsers.Items.Count - 1
+                                If LVUsers.Items(t).Checked = True Then
+                                    ' Each user row is one template row, found again by EnrollNo,
+                                    ' FingerNumber (column 3) and ReaderId (column 2). Changing the column
+                                    ' order above breaks this lookup. Only the first matching row is sent.
+                                    m_sql = "Select * from FingerPrintTemplates where EnrollNo='" & Replace(LVUsers.Items(t).Text, "'", "''") & "' and FingerNumber=" & LVUsers.Items(t).SubItems(3).Text & " and ReaderId=" & LVUsers.Items(t).SubItems(2).Text & ""
+                                    m_DT = DBObj.GetDataTable(m_sql)
+                                    If m_DT.Rows.Count <> 0 Then
+                                        m_DR = m_DT.Rows(0)
+                                        ' Name & "" turns a null Name into "", Val a null or empty
+                                        ' FPPassword into 0, and a null FaceTemplate is also sent as "".
+                                        ' The RFID flag comes from the target reader's row, not from the
+                                        ' source reader.
+                                        ReaderObj.Upload_Users(m_ReaderNo, m_DR("EnrollNo"), IIf(m_DR("Name") & "" = "", "", m_DR("Name")), m_DR("FingerNumber"), m_DR("Privilege"), m_DR("Features"), Val(m_DR("FPPassword") & ""), m_DR("CardNumber"), 0, IIf(LVUpload.Items(s).SubItems(6).Text = "True", True, False), m_DR("VerifyStyle"), IIf(IsDBNull(m_DR("FaceTemplate")), "", m_DR("FaceTemplate")), m_DR("FaceDataLength"))
+                                        ' Success means at least one template was handed to at least one
+                                        ' connected reader. Upload_Users' own result is not used here.
+                                        g_TaskComplete = True
+                                    End If
+                                End If
+                            Next
+                        Finally
+                            ReaderObj.DisconnectReader()
+                        End Try
+                    End If
                 End If
-            End If
-        Next
-        Me.Cursor = Cursors.Default
+            Next
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
         MsgBox(IIf(g_TaskComplete = True, "Uploaded Users.", "Unable to Upload"), IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical))
     End Sub
 

@@ -259,4 +259,28 @@ Public Class ReaderScreensTests
             Assert.Equal("", items(1).SubItems(6).Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DeleteAllUsersOnReadersThatDoNotConnectReportsFailure()
+        AddReaders("T26", "260|I|128")
+        Using d As New Dialogs, f As New FrmDeleteAdminAll
+            f.Show()
+            Ctl(Of ListView)(f, "LV").Items(0).Checked = True
+            Click(f, "ButDeleteAllUsers")
+            Assert.Equal("Unable to Delete All Users.", d.Shown.Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadUsersFromAReaderWithALowercaseInOut()
+        Dim ids() As Integer = AddReaders("T27", "261|i|128")
+        Env.WriteReader("127.0.2.61", "tft=1", "user|26011|Ravi||0|1||128", "finger|26011|0|TPL26011F0")
+        Using d As New Dialogs, f As New FrmDownloadUsers
+            f.Show()
+            Ctl(Of ListView)(f, "LV").Items(0).Checked = True
+            Click(f, "ButDownloadUsers")
+            Assert.Equal({"Downloaded Users."}, d.Shown)
+        End Using
+        Assert.Equal({"26011|TPL26011F0"}, Values("select EnrollNo,Features from FingerPrintTemplates where ReaderId=" & ids(0)))
+    End Sub
 End Class
