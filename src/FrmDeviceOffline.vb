@@ -45,6 +45,8 @@ Public Class FrmDeviceOffline
                     objItem.SubItems.Add("OUT")
                 ElseIf m_dr("InOut").ToString = "B" Then
                     objItem.SubItems.Add("BOTH")
+                Else
+                    objItem.SubItems.Add(m_dr("InOut").ToString)
                 End If
                 objItem.SubItems.Add(m_dr("Area").ToString)
                 objItem.SubItems.Add(m_dr("Location").ToString)
@@ -67,7 +69,7 @@ Public Class FrmDeviceOffline
             MsgBox(ex.Message)
         End Try
 
-        m_DT.Dispose()
+        If m_DT IsNot Nothing Then m_DT.Dispose()
     End Sub
 
     Private Sub FrmDeviceOffline_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -57,6 +57,8 @@ Public Class FrmDeviceStatus
                     objItem.SubItems.Add("OUT")
                 ElseIf m_DR("InOut").ToString = "B" Then
                     objItem.SubItems.Add("BOTH")
+                Else
+                    objItem.SubItems.Add(m_DR("InOut").ToString)
                 End If
                 objItem.SubItems.Add(m_DR("Area").ToString)
                 objItem.SubItems.Add(m_DR("Location").ToString)
@@ -104,8 +106,9 @@ Public Class FrmDeviceStatus
         LVStatus.Columns.Add("Admin Count", 90, HorizontalAlignment.Left)
         LVStatus.Columns.Add("Password Users Count", 150, HorizontalAlignment.Left)
         ' Every reader is queried in turn on the UI thread, so the wait cursor stays on for the
-        ' whole loop.
+        ' whole loop, and the form is disabled so that no click during DoEvents re-enters it.
         Me.Cursor = Cursors.WaitCursor
+        Me.Enabled = False
 
         For i = 0 To LV.Items.Count - 1
             If LV.Items.Item(i).Checked Then
@@ -142,6 +145,7 @@ Public Class FrmDeviceStatus
                 End If
             End If
         Next
+        Me.Enabled = True
         Me.Cursor = Cursors.Default
 
     End Sub

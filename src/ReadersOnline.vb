@@ -14,18 +14,17 @@ Public Class ReadersOnline
         System.Windows.Forms.Application.DoEvents()
         Panel1.Enabled = False
         g_Downloading = True
+        DisplayLogs()
         g_Downloading = False
         Panel1.Enabled = True
-        DisplayLogs()
     End Sub
 
     Private Sub DisplayLogs()
-        ' The text is built day/month/year and CDate parses it with the current culture. A day the
-        ' month lacks throws here, before the Try.
-        m_FromDate = CDate(CboFromDate.Text & "/" & CboMonth.Text & "/" & TxtYear.Text)
-        m_ToDate = CDate(CboToDate.Text & "/" & CboMonth.Text & "/" & TxtYear.Text)
-
         Try
+            ' The text is built day/month/year and parsed day-first (en-GB) whatever the current
+            ' culture. A day the month lacks throws here and is shown by the Catch.
+            m_FromDate = Date.Parse(CboFromDate.Text & "/" & CboMonth.Text & "/" & TxtYear.Text, Globalization.CultureInfo.GetCultureInfo("en-GB"))
+            m_ToDate = Date.Parse(CboToDate.Text & "/" & CboMonth.Text & "/" & TxtYear.Text, Globalization.CultureInfo.GetCultureInfo("en-GB"))
 
             m_sql = "Exec GetDeviceLogList '" & Format(m_FromDate, "dd-MMM-yyyy") & "','" & Format(m_ToDate, "dd-MMM-yyyy") & "'," & CboDevice.SelectedValue & ""
             m_DT = DBObj.GetDataTable(m_sql)

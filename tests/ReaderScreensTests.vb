@@ -272,6 +272,43 @@ Public Class ReaderScreensTests
     End Sub
 
     <Fact>
+    Public Sub DeviceLogListReadsTheDayFirstUnderAMonthFirstCultureAndReportsADayTheMonthLacks()
+        Dim ids() As Integer = AddReaders("T230", "232|B|128")
+        For Each day As String In {"10", "12", "13"}
+            DB.SetData("insert into PunchData(EmpCode,PunchDate,PunchTime,InOut,ReaderId) values ('23001','" & day & "-Nov-2026','08:00','I'," & ids(0) & ")")
+        Next
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Using d As New Dialogs, f As New ReadersOnline
+                f.Show()
+                Ctl(Of ComboBox)(f, "CboDevice").SelectedValue = ids(0)
+                Ctl(Of ComboBox)(f, "CboFromDate").Text = "10"
+                Ctl(Of ComboBox)(f, "CboToDate").Text = "12"
+                Ctl(Of ComboBox)(f, "CboMonth").Text = "11"
+                Ctl(Of TextBox)(f, "TxtYear").Text = "2026"
+                Click(f, "ButView")
+                Assert.Equal({"23001|10/11/2026", "23001|12/11/2026"}, Rows(Ctl(Of ListView)(f, "LV")).Select(Function(r) String.Join("|", r.Split("|"c), 1, 2)))
+                Ctl(Of ComboBox)(f, "CboToDate").Text = "31"
+                Click(f, "ButView")
+                Assert.Single(d.Shown)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeviceOfflineOpensWhenTheReaderQueryFails()
+        g_LocId = ""
+        Using d As New Dialogs, f As New FrmDeviceOffline
+            f.Show()
+            Assert.True(f.Visible)
+            Assert.Empty(Ctl(Of ListView)(f, "LV").Items)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DownloadUsersFromAReaderWithALowercaseInOut()
         Dim ids() As Integer = AddReaders("T27", "261|i|128")
         Env.WriteReader("127.0.2.61", "tft=1", "user|26011|Ravi||0|1||128", "finger|26011|0|TPL26011F0")
@@ -282,5 +319,26 @@ Public Class ReaderScreensTests
             Assert.Equal({"Downloaded Users."}, d.Shown)
         End Using
         Assert.Equal({"26011|TPL26011F0"}, Values("select EnrollNo,Features from FingerPrintTemplates where ReaderId=" & ids(0)))
+    End Sub
+
+    <Fact>
+    Public Sub DeviceStatusIgnoresViewAndExitWhileItPollsTheReaders()
+        AddReaders("T231", "230|I|128", "231|I|128")
+        Env.WriteReader("127.0.2.30", "tft=1", "user|23011|Ravi")
+        Env.WriteReader("127.0.2.31", "tft=1", "user|23012|Usha", "user|23013|Mala")
+        Using d As New Dialogs, f As New FrmDeviceStatus, t As New Timer With {.Interval = 1}
+            f.Show()
+            Ctl(Of CheckBox)(f, "ChkSelectAll").Checked = True
+            AddHandler t.Tick, Sub()
+                                   t.Stop()
+                                   Click(f, "ButViewDeviceStatus")
+                                   Click(f, "ButExit")
+                               End Sub
+            t.Start()
+            Threading.Thread.Sleep(20)
+            Click(f, "ButViewDeviceStatus")
+            Assert.False(f.IsDisposed)
+            Assert.Equal({"230|127.0.2.30|Gate 230|1|0|0|0|0", "231|127.0.2.31|Gate 231|2|0|0|0|0"}, Rows(Ctl(Of ListView)(f, "LVStatus")))
+        End Using
     End Sub
 End Class
