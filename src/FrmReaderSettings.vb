@@ -45,14 +45,16 @@ Public Class FrmReaderSettings
                 Dim lvItem = New ListViewItem()
                 lvItem.Text = m_DR("ReaderNo")
                 lvItem.SubItems.Add(m_DR("IPAddress").ToString)
-                ' Only I, O and B add a cell here; each row needs one so that Area, Location and
-                ' the date and time cells keep their indexes.
+                ' Every row adds one cell here, so that Area, Location and the date and time cells
+                ' keep their indexes; a code other than I, O or B is shown as stored.
                 If m_DR("InOut").ToString = "I" Then
                     lvItem.SubItems.Add("IN")
                 ElseIf m_DR("InOut").ToString = "O" Then
                     lvItem.SubItems.Add("OUT")
                 ElseIf m_DR("InOut").ToString = "B" Then
                     lvItem.SubItems.Add("BOTH")
+                Else
+                    lvItem.SubItems.Add(m_DR("InOut").ToString)
                 End If
                 lvItem.SubItems.Add(m_DR("Area").ToString)
                 lvItem.SubItems.Add(m_DR("Location").ToString)
@@ -93,6 +95,7 @@ Public Class FrmReaderSettings
         If m_count > 1 Then
             MsgBox("IP Address cannot be set on Multiple Readers.Select only one Reader", MsgBoxStyle.Exclamation) : Exit Sub
         End If
+        If m_count = 0 Then Exit Sub
         ' A cancelled dialog leaves g_input empty, which ends the click below.
         g_input = ""
         FrmInput.TxtIP.Text = m_ip
@@ -113,6 +116,7 @@ Public Class FrmReaderSettings
                 ' sent.
                 LVShow()
             End If
+            ReaderObj.DisconnectReader()
         End If
         Me.Cursor = Cursors.Default
     End Sub
@@ -130,6 +134,7 @@ Public Class FrmReaderSettings
         If m_count > 1 Then
             MsgBox("Gateway cannot be set on Multiple Readers.Select only one Reader", MsgBoxStyle.Exclamation) : Exit Sub
         End If
+        If m_count = 0 Then Exit Sub
         g_input = ""
         FrmInput.TxtIP.Text = m_ip
         FrmInput.TxtIP.SelectionLength = Len(m_ip)
@@ -156,6 +161,7 @@ Public Class FrmReaderSettings
         If m_count > 1 Then
             MsgBox("Subnetmask cannot be set on Multiple Readers.Select only one Reader", MsgBoxStyle.Exclamation) : Exit Sub
         End If
+        If m_count = 0 Then Exit Sub
         g_input = ""
         FrmInput.TxtIP.Text = m_ip
         FrmInput.TxtIP.SelectionLength = Len(m_ip)

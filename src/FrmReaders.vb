@@ -35,14 +35,16 @@ Public Class FrmReaders
                 mylist.Text = MyDR("ReaderID").ToString
                 mylist.SubItems.Add(MyDR("ReaderNo").ToString)
                 mylist.SubItems.Add(MyDR("IPAddress").ToString)
-                ' Only I, O and B give an In/Out cell. Any other code adds no subitem, and Area
-                ' and Location then shift one column left.
+                ' I, O and B are shown as words; any other code is shown as stored, so Area and
+                ' Location keep their columns.
                 If MyDR("InOut").ToString = "I" Then
                     mylist.SubItems.Add("IN")
                 ElseIf MyDR("InOut").ToString = "O" Then
                     mylist.SubItems.Add("OUT")
                 ElseIf MyDR("InOut").ToString = "B" Then
                     mylist.SubItems.Add("BOTH")
+                Else
+                    mylist.SubItems.Add(MyDR("InOut").ToString)
                 End If
                 mylist.SubItems.Add(MyDR("Area").ToString)
                 mylist.SubItems.Add(MyDR("Location").ToString)
@@ -188,9 +190,11 @@ Public Class FrmReaders
             MsgBox("Saved the Values", MsgBoxStyle.Information)
         Else
             MsgBox("Could not Save the Values", MsgBoxStyle.Critical)
+            Exit Sub
         End If
 
-        ' The form is reset and the list reloaded whether or not the save worked.
+        ' Only a save that worked resets the form and reloads the list; a failed one keeps the
+        ' entered values to be corrected.
         Clear_All()
         Panel1.Visible = False
         TabReader.SelectedIndex = 0

@@ -21,8 +21,9 @@ Public Class FrmStorePath
     End Sub
 
     Private Sub ButAttLogs_Click(sender As System.Object, e As System.EventArgs) Handles ButAttLogs.Click
-        FBD.ShowDialog()
-        TxtAttlogsPath.Text = FBD.SelectedPath
+        If FBD.ShowDialog() = DialogResult.OK Then
+            TxtAttlogsPath.Text = FBD.SelectedPath
+        End If
     End Sub
 
     Private Sub ButSave_Click(sender As System.Object, e As System.EventArgs) Handles ButSave.Click
@@ -54,7 +55,8 @@ Public Class FrmStorePath
     End Sub
 
     Private Sub ButErrorLogs_Click(sender As System.Object, e As System.EventArgs) Handles ButErrorLogs.Click
-        FBD.ShowDialog()
-        TxtDailyLogsPath.Text = FBD.SelectedPath
+        If FBD.ShowDialog() = DialogResult.OK Then
+            TxtDailyLogsPath.Text = FBD.SelectedPath
+        End If
     End Sub
 End Class

@@ -39,7 +39,8 @@ Public Class ReadersRepository
         End If
 
         m_DT = m_DBObj.GetDataTable("Select * from Readers where ReaderNo=" & ObjReaders.ReaderNo & " and LocId=" & m_LocId & "")
-        If m_DT.Rows.Count <> 0 Then
+        ' An edit always updates its own row, whether or not its number and location are new.
+        If m_DT.Rows.Count <> 0 Or Not m_NewRec Then
             If m_NewRec Then
                 MsgBox("Reader No already exists", MsgBoxStyle.Information)
                 ObjReaders.ReturnValue = False

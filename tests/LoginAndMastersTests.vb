@@ -96,6 +96,8 @@ Public Class LoginAndMastersTests
             Dim readers As New FrmReaders
             AddTwice(readers, "TxtReaderNo", "101", "TxtIPAddress", "127.0.1.10", "TxtArea", "Gate")
             Assert.Equal({"Saved the Values", "Reader No already exists", "Could not Save the Values"}, d.Shown)
+            ' The refused save keeps what was entered, to be corrected.
+            Assert.Equal("127.0.1.10", CStr(Ctl(readers, "TxtIPAddress").Text))
             Dim rows As DataTable = DB.GetDataTable("select * from Readers where ReaderNo=101")
             Assert.Equal(1, rows.Rows.Count)
             Assert.Equal({"127.0.1.10", CStr(loc)}, {CStr(rows.Rows(0)("IPAddress")), CStr(rows.Rows(0)("LocId"))})
@@ -123,6 +125,31 @@ Public Class LoginAndMastersTests
             Dim row As DataRow = DB.GetDataTable("select * from Readers where ReaderNo=103").Rows.Cast(Of DataRow).Single()
             Assert.Equal({"Dock", CStr(locs(1))}, {CStr(row("Area")), CStr(row("LocId"))})
             readers.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AReaderEditedToANewNumberIsUpdatedNotAddedAgain()
+        Dim loc As Integer = AddLocation("TDE")
+        DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId,RFID,VerifyStyle) values (140,'127.0.1.40','I','Gate'," & loc & ",0,128)")
+        Dim reader As New ReaderClass With {.ReaderId = CInt(DB.GetDataTable("select ReaderID from Readers where ReaderNo=140").Rows(0)(0)),
+            .ReaderNo = 141, .ReaderIP = "127.0.1.41", .InOut = "I", .Area = "Gate", .LocId = CStr(loc), .VerifyStyle = 128}
+        Call New ReadersRepository().AddReaders(reader, False)
+        Assert.True(reader.ReturnValue)
+        Assert.Equal({"141"}, DB.GetDataTable("select ReaderNo from Readers where LocId=" & loc).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+    End Sub
+
+    <Fact>
+    Public Sub LogsStorePathKeepsItsPathsWhenTheFolderBrowserIsCancelled()
+        DB.SetData("update LogsStorePath set AttLogsPath='/srv/att',DailyLogsPath='/srv/daily'")
+        Using d As New Dialogs
+            d.Answer = Sub(f) f.DialogResult = DialogResult.Cancel
+            Dim paths As New FrmStorePath
+            paths.Show()
+            Ctl(paths, "ButAttLogs").PerformClick()
+            Ctl(paths, "ButErrorLogs").PerformClick()
+            Assert.Equal({"/srv/att", "/srv/daily"}, {CStr(Ctl(paths, "TxtAttlogsPath").Text), CStr(Ctl(paths, "TxtDailyLogsPath").Text)})
+            paths.Close()
         End Using
     End Sub
 
@@ -181,6 +208,31 @@ Public Class LoginAndMastersTests
             Assert.Contains("Unable to Set Reader IP", d.Shown)
             Assert.True(list.Items(0).Checked)
             Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102").Rows(0)(0)))
+            settings.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReaderSettingsAsksNothingWithNoReaderTickedAndShowsTheClockOfAReaderWithNoDirection()
+        Dim loc As Integer = AddLocation("TDS")
+        g_LocId = "(" & loc & ")"
+        DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId,RFID,VerifyStyle) values (142,'127.0.1.42','','Gate'," & loc & ",0,128)")
+        Env.WriteReader("127.0.1.42", "tft=1")
+        Using d As New Dialogs
+            Dim asked As Boolean
+            d.Answer = Sub(f)
+                           asked = True
+                           Ctl(f, "ButCancel").PerformClick()
+                       End Sub
+            Dim settings As New FrmReaderSettings
+            settings.Show()
+            Ctl(settings, "ButIP").PerformClick()
+            Assert.False(asked)
+            Dim list As ListView = Ctl(settings, "LV")
+            list.Items(0).Checked = True
+            Ctl(settings, "ButShowDateTime").PerformClick()
+            Assert.Equal("Gate", list.Items(0).SubItems(3).Text)
+            Assert.NotEqual("", list.Items(0).SubItems(6).Text)
             settings.Close()
         End Using
     End Sub
