@@ -52,14 +52,13 @@ Public Class AutoMail
                         ' Builds one row holding two ';'-joined lists, using COALESCE so there is
                         ' no leading separator. For example, To rows a@x and b@y give ToMail =
                         ' "a@x;b@y". ISNULL turns "no rows" into an empty string, never NULL. The
-                        ' lists are filtered by MessageTypeId only, not by locid, so any location
-                        ' sharing this id gets the same recipients.
+                        ' lists hold only this location's rows for this MessageTypeId.
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -145,10 +144,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -213,10 +212,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -284,10 +283,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -354,10 +353,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -426,10 +425,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -544,10 +543,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -613,10 +612,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -869,10 +868,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -940,10 +939,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1011,10 +1010,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1079,10 +1078,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1146,10 +1145,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1214,10 +1213,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1283,10 +1282,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1352,10 +1351,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1421,10 +1420,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1491,10 +1490,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1654,10 +1653,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1722,10 +1721,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1839,10 +1838,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1910,10 +1909,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 
@@ -1979,10 +1978,10 @@ Public Class AutoMail
 
                         sSql = "Declare @ToMail as varchar(max)
                                 Declare @CcMail as varchar(max)
-                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='To' 
-                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' ;
-                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR) from MailSendingSettings where MailType='Cc'
-                                and MessageTypeId='" & SqlValue(MessageTypeId) & "'
+                                Select @ToMail=COALESCE(@ToMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='To' 
+                                 and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "' ;
+                                Select  @CcMail=COALESCE(@CcMail + ';', '') + CAST(EmailId AS VARCHAR(max)) from MailSendingSettings where MailType='Cc'
+                                and MessageTypeId='" & SqlValue(MessageTypeId) & "' and locid='" & SqlValue(LocationId) & "'
                                 select ISNULL(@ToMail,'') ToMail,ISNULL(@CcMail,'') CcMail "
 
 

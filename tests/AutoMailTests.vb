@@ -68,6 +68,20 @@ Public Class AutoMailTests
     End Sub
 
     <Fact>
+    Public Sub EachLocationsReportGoesToItsOwnRecipients()
+        ' Two locations take the same report, each with its own recipient; one address is over 30 characters.
+        For Each loc As String In {"TB1|35001|attendance.reports.tb1@plant.x.test", "TB2|35002|tb2@x.test"}
+            Dim f() As String = loc.Split("|"c)
+            DB.SetData("insert into MailSendingSettings(locid,MessageTypeId,MailType,EmailId) select " & AddLocation(f(0), f(1) & "|Absent|Stores|G") & ",MessageTypeId,'To','" & f(2) & "' from MessageType where MessageType='continuous absenteeism'")
+        Next
+
+        Dim mails() As String = RunReport("ContinueAbsentMail")
+
+        Assert.Equal({"X-RcptTo: attendance.reports.tb1@plant.x.test", "X-RcptTo: tb2@x.test"},
+                     mails.Select(Function(m) m.Split(vbLf(0)).First(Function(l) l.StartsWith("X-RcptTo:"))).OrderBy(Function(l) l).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ReportProceduresKeepToTheirRules()
         Dim locid As Integer = AddLocation("T33", "30021|Nine|Stores|G", "30022|NinePlus|Stores|G", "30023|Single|Stores|G", "30024|None|Stores|G", "30025|TenAgo|Stores|G", "30026|ElevenAgo|Stores|G")
         Punch("30021", Yesterday, "08:00", "17:00")

@@ -97,7 +97,8 @@ GO
 
 -- The tables and procedures of AutoMail's scheduled reports.
 -- Recipients: a location gets a report when MailSendingSettings has a row for that location and the
--- report's MessageType; the report then goes to every To and Cc address stored for that MessageTypeId.
+-- report's MessageType; the report then goes to every To and Cc address stored for that location and
+-- MessageTypeId.
 -- Contractor reports go to Contractor.EmailId (several addresses separated by ';').
 -- Employee.EmpCode is the readers' enroll number (PunchData.EmpCode); Gender is M or F; Contid is the
 -- employee's contractor (NULL for own staff). Days are counted back from today; "the previous day" is

@@ -34,7 +34,8 @@
 ' - Operators: + adds numbers, joins strings, adds days to a datetime; - subtracts; * / % as usual.
 '   NULL in + or - gives NULL.
 ' - Functions: ISNULL, COALESCE, GETDATE(), DATEADD(part, n, d), DATEDIFF(part, a, b) (boundaries
-'   crossed), DATEPART(part, d), DATENAME(month|weekday, d), YEAR, MONTH, DAY, CAST(x AS type),
+'   crossed), DATEPART(part, d), DATENAME(month|weekday, d), YEAR, MONTH, DAY, CAST(x AS type)
+'   (varchar or nvarchar without a length: the first 30 characters),
 '   CONVERT(type, x [, style]) (styles 101, 103, 104, 105, 106, 108, 111, 112, 120, 23 for dates to
 '   varchar), LEN, LEFT, RIGHT, SUBSTRING, CHARINDEX, UPPER, LOWER, LTRIM, RTRIM, REPLACE, ABS,
 '   ROUND, COUNT, SUM, MIN, MAX, AVG, SCOPE_IDENTITY(), @@IDENTITY, @@ROWCOUNT.

@@ -328,7 +328,9 @@ Public Class Session
                 Return "tsql('conv'," & Lit(k(0).Text) & R(k, k.FindIndex(Function(x) x.Is_(","))) & ")"
             Case "CAST"
                 Dim a = k.FindLastIndex(Function(x) x.Up = "AS")
-                Return "tsql('conv'," & Lit(k(a + 1).Text) & "," & R(k, 0, a) & ")"
+                ' A varchar or nvarchar without a length holds 30 characters.
+                Dim c = "tsql('conv'," & Lit(k(a + 1).Text) & "," & R(k, 0, a) & ")"
+                Return If(a + 2 = k.Count AndAlso (k(a + 1).Up = "VARCHAR" OrElse k(a + 1).Up = "NVARCHAR"), "substr(" & c & ",1,30)", c)
         End Select
         Return f.Text & "(" & R(k) & ")"
     End Function
