@@ -2030,7 +2030,7 @@ Public Class AutoMail
         ' The title is also the file name, so it must contain only characters valid in a Windows
         ' file name. Titles that include a contractor, employee code or name inherit whatever
         ' characters that value has.
-        xlFileName = sReportTitle + ".xls"
+        xlFileName = sReportTitle + ".xlsx"
         Dim FilePath As String
         ' All reports are written to the Mails folder under the executable's folder, so runs share
         ' one folder.
@@ -2101,11 +2101,11 @@ Public Class AutoMail
             RowNo = RowNo + dt.Rows.Count
 
             ' Worked numbers for 3 data rows: headers on row 5, data on rows 6 to 8. RowNo becomes
-            ' 6 + 3 = 9 and rowEnd becomes 10. Borders cover rows 5 to 10 across iColCount
+            ' 6 + 3 = 9 and rowEnd becomes 8. Borders cover rows 5 to 8 across iColCount
             ' columns.
             Dim iColCount As Integer = dt.Columns.Count
             Dim ColStart As Integer = 5
-            Dim rowEnd As Integer = RowNo + 1
+            Dim rowEnd As Integer = RowNo - 1
             With wsReport
                 .Cells(ColStart, 1, rowEnd, iColCount).Style.Border.Left.Style = Style.ExcelBorderStyle.Thin
                 .Cells(ColStart, 1, rowEnd, iColCount).Style.Border.Right.Style = Style.ExcelBorderStyle.Thin
@@ -2120,7 +2120,7 @@ Public Class AutoMail
                 .View.FreezePanes(6, 1)
             End With
 
-            wsReport.Cells(wsReport.Dimension.Address).AutoFitColumns()
+            wsReport.Cells(1, 2, wsReport.Dimension.End.Row, wsReport.Dimension.End.Column).AutoFitColumns()
 
             ' The same title recurs for every location, contractor or run that shares it, so an
             ' older file of that name is removed before saving. That file must not still be open,
@@ -2255,6 +2255,7 @@ Public Class AutoMail
                 ' stream the attachment opened. Without this, the next report with the same title
                 ' could not delete or replace the file.
                 message.Dispose()
+                mailClient.Dispose()
             End Try
 
         Else

@@ -8,11 +8,11 @@ Public Class SMTPEMail
     Dim ObjSMTPSettings As New SMTPSettingsClass
     Dim m_sql As String
 
-    Public Sub SendMail(ByVal m_MailTo As String, ByVal m_Subject As String, ByVal m_Body As String)
+    Public Function SendMail(ByVal m_MailTo As String, ByVal m_Subject As String, ByVal m_Body As String) As Boolean
         'SMTP Settings are stored in database table SMTP settings 
 
         ObjSMTPSettingsRep.GetSMTPSettings(ObjSMTPSettings)
-        If ObjSMTPSettings.SMTPServer = "" Then Exit Sub
+        If ObjSMTPSettings.SMTPServer = "" Then Return False
 
         Dim m_Emailfrom As New MailAddress(ObjSMTPSettings.FromEmail)
         Dim m_Emailto As New MailAddress(m_MailTo)
@@ -25,11 +25,13 @@ Public Class SMTPEMail
 
         Try
             m_client.Host = ObjSMTPSettings.SMTPServer
-            m_client.Credentials = New System.Net.NetworkCredential(ObjSMTPSettings.FromEmail, ObjSMTPSettings.Password)
+            m_client.Credentials = New System.Net.NetworkCredential(ObjSMTPSettings.UserName, ObjSMTPSettings.Password)
             m_client.Send(m_Email)
+            Return True
         Catch ex As Exception
             MsgBox(ex.Message)
+            Return False
         End Try
-    End Sub
+    End Function
 
 End Class

@@ -158,7 +158,7 @@ Public Class AutoMailTests
     End Sub
 
     Private Shared Function Workbook(ByVal sheet As String) As String
-        Return Path.Combine(MailsDir, sheet & ".xls")
+        Return Path.Combine(MailsDir, sheet & ".xlsx")
     End Function
 
     ''' <summary>The header row and the data rows of a report's workbook in Mails, cells joined by "|".</summary>
