@@ -48,6 +48,7 @@ Public Class CreateUserRepository
         m_LocIDString = ObjCreateUser.Locid
         Do
             m_Pos = InStr(m_LocIDString, ",")
+            If m_Pos = 0 Then m_Pos = Len(m_LocIDString) + 1
             m_LocId = Mid(m_LocIDString, 1, m_Pos - 1)
             If Long.TryParse(m_LocId, m_LocNo) Then
                 m_sql = "insert into FPSubUserManagement(UserId,LocId) values (" & ObjCreateUser.UserId & "," & m_LocNo & ")"

@@ -118,8 +118,7 @@ Public Class MDIParent1
 
         m_sql = "Select * from FPUserManagement where UserId=" & g_UserId & ""
         m_DT = m_DBObj.GetDataTable(m_sql)
-        ' If no row matches the user, the four top-level menus keep their designer state, which
-        ' leaves them enabled.
+        ' If no row matches the user, the four top-level menus are disabled.
         If m_DT.Rows.Count <> 0 Then
             m_DR = m_DT.Rows(0)
             ' Each rights column is converted to Boolean here. A disabled top-level menu cannot be
@@ -128,6 +127,11 @@ Public Class MDIParent1
             mnuOperations.Enabled = m_DR("Operations")
             mnuView.Enabled = m_DR("View")
             mnuCreateUser.Enabled = m_DR("UserManagement")
+        Else
+            mnuMaster.Enabled = False
+            mnuOperations.Enabled = False
+            mnuView.Enabled = False
+            mnuCreateUser.Enabled = False
         End If
 
         ' InStr returns the 1-based position of the match, or 0 when there is none, and IIf treats

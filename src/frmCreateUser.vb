@@ -195,6 +195,8 @@ Public Class FrmCreateUser
         For I = 0 To LVLoc.Items.Count - 1
             If InStr("," & CreateUserObj.Locid, "," & LVLoc.Items(I).Text & ",") Then
                 LVLoc.Items(I).Checked = True
+            Else
+                LVLoc.Items(I).Checked = False
             End If
         Next
 
@@ -219,6 +221,7 @@ Public Class FrmCreateUser
 
     Private Sub ButCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButCancel.Click
         Clear_All()
+        TreeViewClear()
         Panel1.Visible = False
         TabUser.SelectedIndex = 0
         LVShow()

@@ -76,6 +76,66 @@ Public Class LoginAndMastersTests
     End Sub
 
     <Fact>
+    Public Sub AUserDeletedAsItLogsInGetsNoTopMenus()
+        DB.SetData("insert into FPUserManagement(UserName,Pword,Masters,Operations,[View],UserManagement) values ('tcgone','pw',1,1,1,1)")
+        Using d As New Dialogs
+            Dim sent As Boolean
+            d.Answer = Sub(f)
+                           If sent Then Return
+                           sent = True
+                           Ctl(f, "TxtUserName").Text = "tcgone"
+                           Ctl(f, "TxtPassword").Text = "pw"
+                           ' Another operator deletes the user as its login closes.
+                           Ctl(f, "ButOK").PerformClick()
+                           DB.SetData("delete from FPUserManagement where UserName='tcgone'")
+                       End Sub
+            Dim main As New MDIParent1
+            main.Show()
+            For Each menu As String In Menus.Take(4)
+                Assert.False(CBool(Ctl(main, menu).Enabled), menu)
+            Next
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateUserCarriesNoLocationsOrRightsFromOneUserToTheNext()
+        Dim locs() As Integer = {AddLocation("TC1"), AddLocation("TC2")}
+        Using d As New Dialogs
+            Dim users As New FrmCreateUser
+            users.Show()
+            AddUser(users, "tcfirst", {locs(0)}, "Masters/Location")
+            AddUser(users, "tcsecond", {locs(1)})
+            Dim list As ListView = Ctl(users, "LV")
+            Dim edit = Sub(name As String)
+                           Ctl(users, "TabUser").SelectedIndex = 0
+                           For Each i As ListViewItem In list.Items
+                               i.Selected = i.SubItems(1).Text = name
+                           Next
+                           Ctl(users, "ButEdit").PerformClick()
+                       End Sub
+            edit("tcfirst")
+            edit("tcsecond")
+            Dim locList As ListView = Ctl(users, "LVLoc")
+            Assert.Equal({CStr(locs(1))}, locList.Items.Cast(Of ListViewItem).Where(Function(i) i.Checked).Select(Function(i) i.Text))
+            edit("tcfirst")
+            Ctl(users, "ButCancel").PerformClick()
+            AddUser(users, "tcthird", {locs(1)})
+            Assert.Empty(DB.GetDataTable("select * from FPUserManagement u join FPUserDetails r on r.UserId=u.UserId where u.UserName='tcthird'").Rows)
+            Assert.Equal(0, CInt(DB.GetDataTable("select Masters from FPUserManagement where UserName='tcthird'").Rows(0)(0)))
+            users.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddUserTakesALocationListWithoutATrailingComma()
+        Dim loc As Integer = AddLocation("TC6")
+        Dim user As New CreateUserClass With {.UserName = "tcsix", .Password = "pw", .Locid = CStr(loc)}
+        Call New CreateUserRepository().AddUser(user, True)
+        Assert.Equal(loc, CInt(DB.GetDataTable("select LocId from FPSubUserManagement where UserId=" & user.UserId).Rows(0)(0)))
+    End Sub
+
+    <Fact>
     Public Sub ALocationIsAddedOnce()
         Using d As New Dialogs
             Dim locations As New FrmLocation
