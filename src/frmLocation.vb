@@ -10,6 +10,7 @@ Public Class FrmLocation
 
     Private Sub ButAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButAdd.Click
         LocTab.SelectedIndex = 1
+        clear_All()
         ' Enabling the code box marks add mode for Save.
         TxtLoccode.Enabled = True
         TxtLoccode.Focus()
