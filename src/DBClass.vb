@@ -68,6 +68,7 @@ Public Class DBClass
             'returnings the Data
             Return m_DataReader
         Catch ex As Exception
+            If m_DBCon IsNot Nothing Then m_DBCon.Close()
             Return Nothing
         End Try
     End Function
@@ -157,6 +158,8 @@ Public Class DBClass
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            ' Closing the connection also closes a reader left open on it.
+            If m_DBCon IsNot Nothing Then m_DBCon.Close()
             Return Nothing
         End Try
     End Function
@@ -225,7 +228,12 @@ Public Class DBClass
 
         da = New SqlClient.SqlDataAdapter()
         da.SelectCommand = m_command
-        da.Fill(m_dataset)
+        Try
+            da.Fill(m_dataset)
+        Catch
+            m_DBCon.Close()
+            Throw
+        End Try
         da = Nothing
         m_command = Nothing
         m_DBCon.Close()
@@ -259,14 +267,19 @@ Public Class DBClass
         ' Nothing code is sent as "".
         accessCommand.Parameters.AddWithValue("@TKTNO", If(m_empcode, ""))
         accessCommand.Parameters.AddWithValue("@TMMN", m_TimeMin)
-        Dim m_DataReader As Data.OleDb.OleDbDataReader
+        Dim m_DataReader As Data.OleDb.OleDbDataReader = Nothing
 
-        m_DataReader = accessCommand.ExecuteReader(CommandBehavior.SequentialAccess)
-        If m_DataReader.HasRows Then
-            Return True
-        Else
-            Return False
-        End If
+        Try
+            m_DataReader = accessCommand.ExecuteReader(CommandBehavior.SequentialAccess)
+            If m_DataReader.HasRows Then
+                Return True
+            Else
+                Return False
+            End If
+        Finally
+            If m_DataReader IsNot Nothing Then m_DataReader.Close()
+            Access_DBConnection.Close()
+        End Try
     End Function
 #End Region
 #Region "Executing SQL for DBF"
@@ -281,7 +294,12 @@ Public Class DBClass
         Dim accessCommand As New Data.OleDb.OleDbCommand(m_sql, Access_DBConnection)
 
 
-        accessCommand.ExecuteNonQuery()
+        Try
+            accessCommand.ExecuteNonQuery()
+        Catch
+            Access_DBConnection.Close()
+            Throw
+        End Try
         Access_DBConnection.Close()
 
         Return True

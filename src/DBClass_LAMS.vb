@@ -68,6 +68,7 @@ Public Class DBClass_LAMS
             'returnings the Data
             Return m_DataReader
         Catch ex As Exception
+            If m_DBCon IsNot Nothing Then m_DBCon.Close()
             Return Nothing
         End Try
     End Function
@@ -161,6 +162,8 @@ Public Class DBClass_LAMS
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            ' Closing the connection also closes a reader left open on it.
+            If m_DBCon IsNot Nothing Then m_DBCon.Close()
             Return Nothing
         End Try
     End Function
@@ -236,7 +239,12 @@ Public Class DBClass_LAMS
 
         da = New SqlClient.SqlDataAdapter()
         da.SelectCommand = m_command
-        da.Fill(m_dataset)
+        Try
+            da.Fill(m_dataset)
+        Catch
+            m_DBCon.Close()
+            Throw
+        End Try
         da = Nothing
         m_command = Nothing
         m_DBCon.Close()
@@ -272,15 +280,20 @@ Public Class DBClass_LAMS
         ' the query. A Nothing code is sent as an empty string.
         accessCommand.Parameters.AddWithValue("@TKTNO", If(m_empcode, ""))
         accessCommand.Parameters.AddWithValue("@TMMN", m_TimeMin)
-        Dim m_DataReader As Data.OleDb.OleDbDataReader
+        Dim m_DataReader As Data.OleDb.OleDbDataReader = Nothing
 
-        m_DataReader = accessCommand.ExecuteReader(CommandBehavior.SequentialAccess)
-        ' True when at least one row matches both the code and the minute value.
-        If m_DataReader.HasRows Then
-            Return True
-        Else
-            Return False
-        End If
+        Try
+            m_DataReader = accessCommand.ExecuteReader(CommandBehavior.SequentialAccess)
+            ' True when at least one row matches both the code and the minute value.
+            If m_DataReader.HasRows Then
+                Return True
+            Else
+                Return False
+            End If
+        Finally
+            If m_DataReader IsNot Nothing Then m_DataReader.Close()
+            Access_DBConnection.Close()
+        End Try
     End Function
 #End Region
 #Region "Executing SQL for DBF"
@@ -296,7 +309,12 @@ Public Class DBClass_LAMS
         Dim accessCommand As New Data.OleDb.OleDbCommand(m_sql, Access_DBConnection)
 
 
-        accessCommand.ExecuteNonQuery()
+        Try
+            accessCommand.ExecuteNonQuery()
+        Catch
+            Access_DBConnection.Close()
+            Throw
+        End Try
         Access_DBConnection.Close()
 
         Return True
