@@ -264,7 +264,7 @@ Public Class CommClass
     ''' <summary>
     ''' Copies every user on the reader into FingerPrintTemplates, one row per enrolled finger in
     ''' slots 0 to 9. Rows are keyed on EnrollNo, FingerNumber and ReaderId. The reader stays
-    ''' disabled until EnableDevice with 1 at the end.
+    ''' disabled until EnableDevice with 1, which every way out of the method calls.
     ''' </summary>
     Sub DownloadUsers_FP(ByVal m_ReaderId As Integer, ByVal m_ReaderNo As Integer, ByVal m_VerifyStyle As Integer)
         Dim LineItem As System.Windows.Forms.ListViewItem
@@ -276,6 +276,7 @@ Public Class CommClass
             vRet = AZKEM.ReadAllTemplate(m_ReaderNo)
             Dim dt As DataTable
             If vRet = False Then
+                AZKEM.EnableDevice(m_ReaderNo, 1)
                 MsgBox("Check connectivity", MsgBoxStyle.Critical)
                 Exit Sub
             End If
@@ -324,7 +325,7 @@ Public Class CommClass
                         ' Card rows store a face length of 0.
                         m_FaceTmpLength = 0
                         If m_CardNumber <> "" And m_CardNumber <> "0" Then
-                            m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and ReaderId=" & m_ReaderId & ""
+                            m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                             dt = DBObj.GetDataTable(m_sql)
                             If dt.Rows.Count Then
                                 m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=132,Faceindex=50,FaceTemplate='" & SqlText(m_TFTTmpdata) & "',FaceDataLength=" & m_FaceTmpLength & " where EnrollNo='" & SqlText(m_TFTEnrollNumber) & "' and fingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
@@ -343,6 +344,8 @@ LoopForward:
 
             vRet = AZKEM.EnableDevice(m_ReaderNo, 1)
         Catch ex As Exception
+            AZKEM.EnableDevice(m_ReaderNo, 1)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -359,6 +362,7 @@ LoopForward:
             vRet = AZKEM.ReadAllTemplate(m_ReaderNo)
             Dim dt As DataTable
             If vRet = False Then
+                AZKEM.EnableDevice(m_ReaderNo, 1)
                 MsgBox("Check connectivity", MsgBoxStyle.Critical)
                 Exit Sub
             End If
@@ -404,7 +408,7 @@ LoopForward:
                             Else
                                 vRet = AZKEM.GetStrCardNumber(m_CardNumber)
                                 If m_CardNumber <> "" And m_CardNumber <> "0" Then
-                                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and ReaderId=" & m_ReaderId & ""
+                                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                                     dt = DBObj.GetDataTable(m_sql)
                                     If dt.Rows.Count Then
                                         m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=" & m_VerifyStyle & ",Faceindex=50,FaceTemplate='" & SqlText(m_TFTTmpdata) & "',FaceDataLength=" & m_FaceTmpLength & " where EnrollNo='" & SqlText(m_TFTEnrollNumber) & "' and fingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
@@ -429,9 +433,9 @@ LoopForward2:
 ' One row under finger number 0 carries the face template and card number for users with no stored
 ' finger.
 FingerNotAvailable:
-                    m_FingerNo = 0
+                    m_FingerNo = 0 : m_Tmpdata = ""
                     vRet = AZKEM.GetStrCardNumber(m_CardNumber)
-                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and  ReaderId=" & m_ReaderId & ""
+                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                     dt = DBObj.GetDataTable(m_sql)
                     If dt.Rows.Count Then
                         m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=" & m_VerifyStyle & ",Faceindex=50,FaceTemplate='" & SqlText(m_TFTTmpdata) & "',FaceDataLength=" & m_FaceTmpLength & " where EnrollNo='" & SqlText(m_TFTEnrollNumber) & "' and fingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
@@ -469,7 +473,7 @@ FingerNotAvailable:
                             ' DownloadUsers_FP.
                             vRet = AZKEM.GetStrCardNumber(m_CardNumber)
                             If m_CardNumber <> "" And m_CardNumber <> "0" Then
-                                m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and ReaderId=" & m_ReaderId & ""
+                                m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                                 dt = DBObj.GetDataTable(m_sql)
                                 If dt.Rows.Count Then
                                     m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=" & m_VerifyStyle & ",Facedatalength=" & m_FaceTmpLength & "" & _
@@ -488,6 +492,8 @@ LoopForward3:
             End While
             vRet = AZKEM.EnableDevice(m_ReaderNo, 1)
         Catch ex As Exception
+            AZKEM.EnableDevice(m_ReaderNo, 1)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -501,11 +507,15 @@ LoopForward3:
             m_Photopath = ConfigurationManager.AppSettings("Photopath")
             AZKEM.EnableDevice(m_ReaderNo, 0)
             vRet = AZKEM.GetSysOption(m_ReaderNo, "~ZKFPVersion", m_Value)
+            vRet = AZKEM.GetFirmwareVersion(m_ReaderNo, m_Version)
             m_TFT = AZKEM.IsTFTMachine(m_ReaderNo)
-            ' Card number and group are set on the SDK object before the user record is written,
-            ' and only when given. An empty card or a group of 0 makes no call.
+            ' Card number and group are set on the SDK object before the user record is written.
+            ' The SDK keeps the last card set, so an empty card is set as "0" (no card); a group
+            ' of 0 makes no call.
             If m_CardNumber <> "" Then
                 vRet = AZKEM.SetStrCardNumber(m_CardNumber)
+            Else
+                vRet = AZKEM.SetStrCardNumber("0")
             End If
             If m_GroupNumber <> 0 Then
                 AZKEM.AccGroup = m_GroupNumber
@@ -528,9 +538,8 @@ LoopForward3:
             ElseIf m_TFT = True Then
                 vRet = AZKEM.SSR_SetUserInfo(m_ReaderNo, m_TFTEnrollNumber, m_Name, "", m_Privilege, True)
                 vRet = AZKEM.SetUserInfoEx(m_ReaderNo, m_EnrollNumber, m_VerifyStyle, 0)
-                ' m_Version is not read in this method; it holds the firmware string left by the
-                ' last GetFirmwareVersion call on this object. Characters 5 to 8 are taken as a
-                ' number, so a string whose characters 5 to 8 read 6.60 yields 6.6.
+                ' m_Version holds the reader's firmware string read above. Characters 5 to 8 are
+                ' taken as a number, so a string whose characters 5 to 8 read 6.60 yields 6.6.
                 m_Version = Mid(m_Version, 5, 4)
                 m_Version = Val(m_Version)
                 If Not m_tmpdata = "" Then
@@ -567,6 +576,7 @@ LoopForward3:
             AZKEM.RefreshData(m_ReaderNo)
             AZKEM.EnableDevice(m_ReaderNo, 1)
         Catch ex As Exception
+            AZKEM.EnableDevice(m_ReaderNo, 1)
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -655,7 +665,7 @@ LoopForward3:
 
             If vRet = False Then
                 MsgBox("Check connectivity", MsgBoxStyle.Critical)
-                Exit Sub
+                GoTo EnableReader
             End If
             LineItem = New System.Windows.Forms.ListViewItem
             g_ReaderCount = 0
@@ -703,7 +713,7 @@ LoopForward3:
                             Else
                                 vRet = AZKEM.GetStrCardNumber(m_CardNumber)
                                 If m_CardNumber <> "" And m_CardNumber <> "0" Then
-                                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and ReaderId=" & m_ReaderId & ""
+                                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                                     dt = DBObj.GetDataTable(m_sql)
                                     If dt.Rows.Count Then
                                         m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=" & m_VerifyStyle & ",Faceindex=50,FaceTemplate='" & SqlText(m_TFTTmpdata) & "',FaceDataLength=" & m_FaceTmpLength & " where EnrollNo='" & SqlText(m_TFTEnrollNumber) & "' and fingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
@@ -726,9 +736,9 @@ LoopForward2:
                         End If
                     End If
 FingerNotAvailable:
-                    m_FingerNo = 0
+                    m_FingerNo = 0 : m_Tmpdata = ""
                     vRet = AZKEM.GetStrCardNumber(m_CardNumber)
-                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and  ReaderId=" & m_ReaderId & ""
+                    m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                     dt = DBObj.GetDataTable(m_sql)
                     If dt.Rows.Count Then
                         m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=" & m_VerifyStyle & ",Faceindex=50,FaceTemplate='" & SqlText(m_TFTTmpdata) & "',FaceDataLength=" & m_FaceTmpLength & " where EnrollNo='" & SqlText(m_TFTEnrollNumber) & "' and fingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
@@ -764,7 +774,7 @@ FingerNotAvailable:
                             vRet = AZKEM.GetStrCardNumber(m_CardNumber)
                             m_FaceTmpLength = 0
                             If m_CardNumber <> "" And m_CardNumber <> "0" Then
-                                m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and ReaderId=" & m_ReaderId & ""
+                                m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                                 dt = DBObj.GetDataTable(m_sql)
                                 If dt.Rows.Count Then
                                     m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=" & m_VerifyStyle & ",FaceDataLength=" & m_FaceTmpLength & "" & _
@@ -786,6 +796,8 @@ LoopForward5:
 EnableReader:
             vRet = AZKEM.EnableDevice(m_ReaderNo, 1)
         Catch ex As Exception
+            AZKEM.EnableDevice(m_ReaderNo, 1)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -802,7 +814,7 @@ EnableReader:
             Dim dt As DataTable
             If vRet = False Then
                 MsgBox("Check connectivity", MsgBoxStyle.Critical)
-                Exit Sub
+                GoTo EnableReader
             End If
             LineItem = New System.Windows.Forms.ListViewItem
             g_ReaderCount = 0
@@ -843,7 +855,7 @@ EnableReader:
                         vRet = AZKEM.GetStrCardNumber(m_CardNumber)
                         m_FaceTmpLength = 0
                         If m_CardNumber <> "" And m_CardNumber <> "0" Then
-                            m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and ReaderId=" & m_ReaderId & ""
+                            m_sql = "Select enrollNo from FingerPrintTemplates where enrollNo='" & SqlText(m_TFTEnrollNumber) & "' and FingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
                             dt = DBObj.GetDataTable(m_sql)
                             If dt.Rows.Count Then
                                 m_sql = "Update FingerPrintTemplates set [name]='" & SqlText(m_Name) & "',FPPassword='" & SqlText(m_Password) & "',Privilege=" & m_Privilege & ",Features='" & SqlText(m_Tmpdata) & "',CardNumber='" & SqlText(m_CardNumber) & "',VerifyStyle=132,Faceindex=50,FaceTemplate='" & SqlText(m_TFTTmpdata) & "',FaceDataLength=" & m_FaceTmpLength & " where EnrollNo='" & SqlText(m_TFTEnrollNumber) & "' and fingerNumber=" & m_FingerNo & " and ReaderId=" & m_ReaderId & ""
@@ -862,6 +874,8 @@ LoopForward:
 EnableReader:
             vRet = AZKEM.EnableDevice(m_ReaderNo, 1)
         Catch ex As Exception
+            AZKEM.EnableDevice(m_ReaderNo, 1)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

@@ -45,4 +45,45 @@ Public Class CommClassTests
         Assert.Equal(1, DB.GetDataTable("select * from Readerstatus where ReaderNo=43").Rows.Count)
         Assert.IsType(Of Date)(DB.GetDataTable("select DisconnectTime from Readers where ReaderNo=43").Rows(0)(0))
     End Sub
+
+    <Fact>
+    Public Sub AFailedTemplateReadLeavesTheReaderEnabled()
+        Env.WriteReader("127.0.0.50", "tft=1", "fail=ReadAllTemplate", "user|5001|Ravi")
+        Dim comm As New CommClass
+        Assert.True(comm.ConnectReader(50, "127.0.0.50", False))
+        Using d As New Dialogs
+            comm.DownloadUsers_FP(50, 50, 1)
+            Assert.Contains("enabled=1", Env.ReadReader("127.0.0.50"))
+            comm.DownloadSingleUser_Face(50, 50, "5001", 15)
+            Assert.Contains("enabled=1", Env.ReadReader("127.0.0.50"))
+            Assert.Equal({"Check connectivity", "Check connectivity"}, d.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CardAndFaceRowsAreStoredBesideTheUsersOtherRows()
+        Env.WriteReader("127.0.0.51", "tft=1",
+                        "user|5011|Ravi||0|1|7788", "finger|5011|0|TPL5011F0",
+                        "user|5012|Meena", "finger|5012|3|TPL5012F3", "face|5012|FACE5012",
+                        "user|5013|Arun", "finger|5013|9|TPL5013F9",
+                        "user|5014|Nila", "face|5014|FACE5014")
+        Dim comm As New CommClass
+        Assert.True(comm.ConnectReader(51, "127.0.0.51", False))
+        comm.DownloadUsers_FP(51, 51, 1)
+        comm.DownloadUsers_Face(51, 51, 15)
+        Dim rows As String() = DB.GetDataTable("select EnrollNo,FingerNumber,Features,CardNumber,FaceTemplate from FingerPrintTemplates where ReaderId=51 order by EnrollNo,FingerNumber").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
+        Assert.Equal({"5011|0|TPL5011F0|7788|", "5011|9||7788|", "5012|0|||FACE5012", "5012|3|TPL5012F3||", "5013|9|TPL5013F9||", "5014|0|||FACE5014"}, rows)
+    End Sub
+
+    <Fact>
+    Public Sub AUserWithoutACardGetsNoCardOfTheUserBefore()
+        Env.WriteReader("127.0.0.52", "tft=1", "option ~ZKFPVersion=10")
+        Dim comm As New CommClass
+        Assert.True(comm.ConnectReader(52, "127.0.0.52", False))
+        comm.Upload_Users(52, "5021", "Usha", 0, 0, "TPL5021F0", 0, "9911", 0, False, 1, "", 0)
+        comm.Upload_Users(52, "5022", "Vani", 0, 0, "TPL5022F0", 0, "", 0, False, 1, "", 0)
+        Dim reader As String = Env.ReadReader("127.0.0.52")
+        Assert.Contains("user|5021|Usha||0|1|9911|", reader)
+        Assert.DoesNotContain("9911", reader.Substring(reader.IndexOf("user|5022|")))
+    End Sub
 End Class

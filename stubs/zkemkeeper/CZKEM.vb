@@ -3,6 +3,8 @@
 ' plain text file named by its IP address (127.0.0.2.txt) in the folder named by the environment
 ' variable SMARTFP_READERS, or else the folder Readers beside the program. Its lines are
 '   serial=<text>   firmware=<text>   tft=1 (0 or missing: an older reader)   clockoffset=<seconds>
+'   enabled=<0 or 1> (written by EnableDevice; a disabled reader stays so until enabled again)
+'   fail=ReadAllTemplate (the reader cannot send its templates: ReadAllTemplate returns False)
 '   option <name>=<value>
 '   user|enroll|name|password|privilege|enabled (0 or 1)|card|verifystyle
 '   finger|enroll|index|template
@@ -77,13 +79,12 @@ Public Class CZKEM
     End Function
 
     ''' <summary>
-    ''' Adds or rewrites a user with the card set before by SetStrCardNumber; the verify style stays.
+    ''' Adds or rewrites a user with the card last set by SetStrCardNumber; the verify style stays.
     ''' </summary>
     Private Function PutUser(ByVal m_Enroll As String, ByVal m_Name As String, ByVal m_Password As String, ByVal m_Privilege As Integer, ByVal m_Enabled As Boolean) As Boolean
         If UserIndex(m_Enroll) < 0 Then m_Lines.Add("user|" & m_Enroll)
         Dim m_Style = Val(UserFields(m_Enroll)(7))
         m_Lines(UserIndex(m_Enroll)) = String.Join("|", "user", m_Enroll, m_Name, m_Password, m_Privilege, IIf(m_Enabled, 1, 0), m_NewCard, m_Style)
-        m_NewCard = ""
         Return Save()
     End Function
 
@@ -138,7 +139,7 @@ Public Class CZKEM
     End Function
 
     Public Function EnableDevice(ByVal dwMachineNumber As Integer, ByVal bFlag As Boolean) As Boolean
-        Return m_File IsNot Nothing
+        Return Put("enabled=", IIf(bFlag, "1", "0"))
     End Function
 
     Public Function RefreshData(ByVal dwMachineNumber As Integer) As Boolean
@@ -146,7 +147,7 @@ Public Class CZKEM
     End Function
 
     Public Function ReadAllTemplate(ByVal dwMachineNumber As Integer) As Boolean
-        Return m_File IsNot Nothing
+        Return m_File IsNot Nothing AndAlso Look("fail=") <> "ReadAllTemplate"
     End Function
 
     Public Function ReadAllUserID(ByVal dwMachineNumber As Integer) As Boolean
@@ -294,7 +295,7 @@ Public Class CZKEM
     End Function
 
     ''' <summary>
-    ''' Kept for the next SetUserInfo or SSR_SetUserInfo, which uses it up.
+    ''' Kept for every later SetUserInfo or SSR_SetUserInfo until it is set again.
     ''' </summary>
     Public Function SetStrCardNumber(ByVal ACardNumber As String) As Boolean
         m_NewCard = ACardNumber
