@@ -87,6 +87,7 @@ Public Class CommClass
         ' The TCP port is fixed at 4370, so readers listening on another port cannot be reached
         ' through this method.
         ConnectReader = AZKEM.Connect_Net(m_ReaderIP, 4370)
+        Readerobj.ReaderIP = m_ReaderIP
         If ConnectReader Then
             vRet = AZKEM.GetSerialNumber(m_ReaderNo, m_SerialNo)
             AZKEM.RegEvent(m_ReaderNo, 65535)
@@ -117,7 +118,7 @@ Public Class CommClass
         SetDeviceIP = False
         SetDeviceIP = AZKEM.SetDeviceIP(m_ReaderNo, m_ReaderIP)
         If SetDeviceIP Then
-            m_sql = "Update Readers set IPAddress='" & SqlText(m_ReaderIP) & "' where ReaderNo='" & m_ReaderNo & "'"
+            m_sql = "Update Readers set IPAddress='" & SqlText(m_ReaderIP) & "' where ReaderNo='" & m_ReaderNo & "' and IPAddress='" & SqlText(Readerobj.ReaderIP) & "'"
             m_Return = DBObj.SetData(m_sql)
             MsgBox("Set the Reader IP successfully", MsgBoxStyle.Information)
         Else

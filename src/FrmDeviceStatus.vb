@@ -117,7 +117,7 @@ Public Class FrmDeviceStatus
                 m_IP = LV.Items.Item(i).SubItems(2).Text
                 ' Lets the form repaint between blocking device calls.
                 Application.DoEvents()
-                ' A reader that fails to connect gets no row and no message.
+                ' A reader that fails to connect gets no row; ConnectReader shows why.
                 If ReaderObj.ConnectReader(m_ReaderNo, m_IP, True) Then
 
                     Dim objItem As New ListViewItem

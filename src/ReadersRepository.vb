@@ -59,9 +59,9 @@ Public Class ReadersRepository
 
     Public Sub UpdateReaders_DisconnectTime(ByVal ObjReaders As ReaderClass, ByVal m_DisconnectTime As String)
         If m_DisconnectTime = "" Then
-            m_sql = "update Readers set DisconnectTime=Null where ReaderNo=" & ObjReaders.ReaderNo & ""
+            m_sql = "update Readers set DisconnectTime=Null where ReaderNo=" & ObjReaders.ReaderNo & " and IPAddress='" & Replace(ObjReaders.ReaderIP, "'", "''") & "'"
         Else
-            m_sql = "update Readers set DisconnectTime='" & Format(CDate(m_DisconnectTime), "dd-MMM-yyyy HH:mm:ss") & "' where ReaderNo=" & ObjReaders.ReaderNo & " and isnull(DisconnectTime,'')=''"
+            m_sql = "update Readers set DisconnectTime='" & Format(CDate(m_DisconnectTime), "dd-MMM-yyyy HH:mm:ss") & "' where ReaderNo=" & ObjReaders.ReaderNo & " and IPAddress='" & Replace(ObjReaders.ReaderIP, "'", "''") & "' and isnull(DisconnectTime,'')=''"
         End If
         ObjReaders.ReturnValue = m_DBObj.SetData(m_sql)
     End Sub

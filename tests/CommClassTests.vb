@@ -41,9 +41,12 @@ Public Class CommClassTests
     <Fact>
     Public Sub AReaderThatDoesNotAnswerIsMarkedDisconnected()
         DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId) values (43,'127.0.0.4','I','Store',1)")
+        DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId) values (43,'127.0.0.5','I','Store',2)")
         Assert.False(New CommClass().ConnectReader(43, "127.0.0.4", False))
         Assert.Equal(1, DB.GetDataTable("select * from Readerstatus where ReaderNo=43").Rows.Count)
-        Assert.IsType(Of Date)(DB.GetDataTable("select DisconnectTime from Readers where ReaderNo=43").Rows(0)(0))
+        ' Only the reader at that address, not another location's reader 43, is marked.
+        Assert.IsType(Of Date)(DB.GetDataTable("select DisconnectTime from Readers where ReaderNo=43 and IPAddress='127.0.0.4'").Rows(0)(0))
+        Assert.IsType(Of DBNull)(DB.GetDataTable("select DisconnectTime from Readers where ReaderNo=43 and IPAddress='127.0.0.5'").Rows(0)(0))
     End Sub
 
     <Fact>

@@ -240,6 +240,8 @@ Public Class LoginAndMastersTests
         Dim loc As Integer = AddLocation("T1S")
         g_LocId = "(" & loc & ")"
         DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId,RFID,VerifyStyle) values (102,'127.0.1.1','I','Gate'," & loc & ",0,128)")
+        ' Another location's reader with the same number keeps its own address.
+        DB.SetData("insert into Readers(ReaderNo,IPAddress,InOut,Area,LocId,RFID,VerifyStyle) values (102,'127.0.1.5','I','Gate'," & AddLocation("T1U") & ",0,128)")
         Env.WriteReader("127.0.1.1", "tft=1")
         Env.WriteReader("127.0.1.3", "tft=1")
         Using d As New Dialogs
@@ -257,8 +259,9 @@ Public Class LoginAndMastersTests
             Ctl(settings, "ButIP").PerformClick()
             Assert.False(File.Exists(Path.Combine(Env.ReadersDir, "127.0.1.1.txt")))
             Assert.Contains("option NetMask=255.255.255.0", Env.ReadReader("127.0.1.2"))
-            Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102").Rows(0)(0)))
+            Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102 and LocId=" & loc).Rows(0)(0)))
             Assert.Equal("127.0.1.2", list.Items(0).SubItems(1).Text)
+            Assert.Equal(1, DB.GetDataTable("select * from Readers where ReaderNo=102 and IPAddress='127.0.1.5'").Rows.Count)
 
             ' A reader already answers on 127.0.1.3, so the change is refused and the grid, not
             ' reloaded, keeps its tick.
@@ -267,7 +270,7 @@ Public Class LoginAndMastersTests
             Ctl(settings, "ButIP").PerformClick()
             Assert.Contains("Unable to Set Reader IP", d.Shown)
             Assert.True(list.Items(0).Checked)
-            Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102").Rows(0)(0)))
+            Assert.Equal("127.0.1.2", CStr(DB.GetDataTable("select IPAddress from Readers where ReaderNo=102 and LocId=" & loc).Rows(0)(0)))
             settings.Close()
         End Using
     End Sub
