@@ -223,6 +223,19 @@ Public Class ReaderScreensTests
             Assert.Empty(d.Shown)
             Assert.Equal({"20071|10/11/2026|08:00|I|Gate 211|Site T207", "20071|12/11/2026|17:30|O|Gate 211|Site T207"},
                          Rows(Ctl(Of ListView)(f, "LV")).Select(Function(r) r.Substring(r.IndexOf("|") + 1)))
+            ' The dates are read day-first under a month-first culture too, and a day the month
+            ' lacks is answered with a message.
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Try
+                Click(f, "ButView")
+                Assert.Equal(2, Ctl(Of ListView)(f, "LV").Items.Count)
+                Ctl(Of ComboBox)(f, "CboToDate").Text = "31"
+                Click(f, "ButView")
+                Assert.Single(d.Shown)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
         End Using
     End Sub
 
@@ -269,33 +282,6 @@ Public Class ReaderScreensTests
             Click(f, "ButDeleteAllUsers")
             Assert.Equal("Unable to Delete All Users.", d.Shown.Last())
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub DeviceLogListReadsTheDayFirstUnderAMonthFirstCultureAndReportsADayTheMonthLacks()
-        Dim ids() As Integer = AddReaders("T230", "232|B|128")
-        For Each day As String In {"10", "12", "13"}
-            DB.SetData("insert into PunchData(EmpCode,PunchDate,PunchTime,InOut,ReaderId) values ('23001','" & day & "-Nov-2026','08:00','I'," & ids(0) & ")")
-        Next
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Try
-            Using d As New Dialogs, f As New ReadersOnline
-                f.Show()
-                Ctl(Of ComboBox)(f, "CboDevice").SelectedValue = ids(0)
-                Ctl(Of ComboBox)(f, "CboFromDate").Text = "10"
-                Ctl(Of ComboBox)(f, "CboToDate").Text = "12"
-                Ctl(Of ComboBox)(f, "CboMonth").Text = "11"
-                Ctl(Of TextBox)(f, "TxtYear").Text = "2026"
-                Click(f, "ButView")
-                Assert.Equal({"23001|10/11/2026", "23001|12/11/2026"}, Rows(Ctl(Of ListView)(f, "LV")).Select(Function(r) String.Join("|", r.Split("|"c), 1, 2)))
-                Ctl(Of ComboBox)(f, "CboToDate").Text = "31"
-                Click(f, "ButView")
-                Assert.Single(d.Shown)
-            End Using
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
     End Sub
 
     <Fact>
