@@ -2056,7 +2056,7 @@ Public Class AutoMail
 
             Dim RowNo, ColNo As Integer
             ' RowNo is raised to 5 before the headers are written. If this start value changes,
-            ' ColStart and FreezePanes below must move with it.
+            ' HeaderRow and FreezePanes below must move with it.
             RowNo = 4
             ColNo = 0
             ' dt receives only the DisplayColumns, in array order. A name not present in dtReport
@@ -2104,13 +2104,13 @@ Public Class AutoMail
             ' 6 + 3 = 9 and rowEnd becomes 8. Borders cover rows 5 to 8 across iColCount
             ' columns.
             Dim iColCount As Integer = dt.Columns.Count
-            Dim ColStart As Integer = 5
+            Dim HeaderRow As Integer = 5
             Dim rowEnd As Integer = RowNo - 1
             With wsReport
-                .Cells(ColStart, 1, rowEnd, iColCount).Style.Border.Left.Style = Style.ExcelBorderStyle.Thin
-                .Cells(ColStart, 1, rowEnd, iColCount).Style.Border.Right.Style = Style.ExcelBorderStyle.Thin
-                .Cells(ColStart, 1, rowEnd, iColCount).Style.Border.Top.Style = Style.ExcelBorderStyle.Thin
-                .Cells(ColStart, 1, rowEnd, iColCount).Style.Border.Bottom.Style = Style.ExcelBorderStyle.Thin
+                .Cells(HeaderRow, 1, rowEnd, iColCount).Style.Border.Left.Style = Style.ExcelBorderStyle.Thin
+                .Cells(HeaderRow, 1, rowEnd, iColCount).Style.Border.Right.Style = Style.ExcelBorderStyle.Thin
+                .Cells(HeaderRow, 1, rowEnd, iColCount).Style.Border.Top.Style = Style.ExcelBorderStyle.Thin
+                .Cells(HeaderRow, 1, rowEnd, iColCount).Style.Border.Bottom.Style = Style.ExcelBorderStyle.Thin
                 ' Dimension is never Nothing here, because A1 is always written. Since Dimension
                 ' includes A1, the title text also counts in column A's fit.
                 .Cells(.Dimension.Address).AutoFitColumns()
@@ -2230,7 +2230,7 @@ Public Class AutoMail
             '--------Attachemnt adding --------------
 
             ' Create  the file attachment for this e-mail message.
-            Dim data As New System.Net.Mail.Attachment(sFileName.ToString)
+            Dim data As New System.Net.Mail.Attachment(sFileName)
 
             ' Add the attachment
             message.Attachments.Add(data)

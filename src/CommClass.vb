@@ -565,7 +565,7 @@ LoopForward3:
                 ' Concatenating with "" turns a Nothing template into an empty string, so a
                 ' missing face skips both the face and the photo upload.
                 If "" & m_FaceTemplate & "" <> "" Then
-                    vRet = AZKEM.SetUserFaceStr(m_ReaderNo, (m_TFTEnrollNumber), 50, (m_FaceTemplate), CInt(m_FaceDataLength))
+                    vRet = AZKEM.SetUserFaceStr(m_ReaderNo, (m_TFTEnrollNumber), 50, (m_FaceTemplate), m_FaceDataLength)
                     ' The photo path is Photopath joined directly to "<enroll>.jpg" with no
                     ' separator added, so the setting must end with a path separator. The download
                     ' calls pass the folder separately.
@@ -890,7 +890,6 @@ EnableReader:
         End If
 
         Mins = Mid(m_Hours, 1, 2) * 60 + Mid(m_Hours, 4, 2)
-        Mins = Mins
         Return Mins
     End Function
 

@@ -176,7 +176,7 @@ Public Class FrmReaderSettings
     End Sub
 
     Private Sub ButShowDateTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButShowDateTime.Click
-        Dim m_DT As String
+        Dim m_DateTime As String
         Dim i As Integer
         Me.Cursor = Cursors.WaitCursor
         For i = 0 To LV.Items.Count - 1
@@ -185,11 +185,11 @@ Public Class FrmReaderSettings
                 m_ip = LV.Items(i).SubItems(1).Text
                 ' A reader that does not connect keeps its previous date and time cells.
                 If ReaderObj.ConnectReader(m_ReaderNo, m_ip, True) Then
-                    m_DT = ReaderObj.GetDeviceDateTime(m_ReaderNo)
+                    m_DateTime = ReaderObj.GetDeviceDateTime(m_ReaderNo)
                     ' Splits on fixed positions: 10 characters of date, one separator, then the
                     ' time from character 12.
-                    LV.Items(i).SubItems(5).Text = Mid(m_DT, 1, 10)
-                    LV.Items(i).SubItems(6).Text = Mid(m_DT, 12)
+                    LV.Items(i).SubItems(5).Text = Mid(m_DateTime, 1, 10)
+                    LV.Items(i).SubItems(6).Text = Mid(m_DateTime, 12)
                     ReaderObj.DisconnectReader()
                 End If
             End If
@@ -198,7 +198,7 @@ Public Class FrmReaderSettings
     End Sub
 
     Private Sub ButSetDateTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButSetDateTime.Click
-        Dim m_DT As String
+        Dim m_DateTime As String
         Dim i As Integer
         Me.Cursor = Cursors.WaitCursor
         For i = 0 To LV.Items.Count - 1
@@ -209,9 +209,9 @@ Public Class FrmReaderSettings
                     ReaderObj.SetDeviceDateTime(m_ReaderNo)
                     ' Shows the PC's time in the same dd/MM/yyyy HH:mm:ss layout; nothing is read
                     ' back from the reader.
-                    m_DT = Now().ToString("dd/MM/yyyy HH:mm:ss")
-                    LV.Items(i).SubItems(5).Text = Mid(m_DT, 1, 10)
-                    LV.Items(i).SubItems(6).Text = Mid(m_DT, 12)
+                    m_DateTime = Now().ToString("dd/MM/yyyy HH:mm:ss")
+                    LV.Items(i).SubItems(5).Text = Mid(m_DateTime, 1, 10)
+                    LV.Items(i).SubItems(6).Text = Mid(m_DateTime, 12)
                     ReaderObj.DisconnectReader()
                 End If
             End If

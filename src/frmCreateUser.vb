@@ -54,23 +54,23 @@ Public Class FrmCreateUser
     End Sub
 
     Public Sub TreeViewShow()
-        Dim Mastae As TreeNode
+        Dim Masters As TreeNode
         Dim Transaction As TreeNode
         Dim View As TreeNode
         Dim UserEdit As TreeNode
 
 
-        Mastae = TV.Nodes.Add("Masters", "Masters")
+        Masters = TV.Nodes.Add("Masters", "Masters")
 
-        Mastae.Expand()
+        Masters.Expand()
         Transaction = TV.Nodes.Add("Operations", "Operations")
         View = TV.Nodes.Add("View", "View")
         UserEdit = TV.Nodes.Add("UserManagement", "UserManagement")
-        Mastae.Nodes.Add("Location", "Location")
-        Mastae.Nodes.Add("Readers", "Readers")
-        Mastae.Nodes.Add("LogsStorePath", "LogsStorePath")
-        Mastae.Nodes.Add("FTPSettings", "FTPSettings")
-        Mastae.Nodes.Add("SMTPSettings", "SMTPSettings")
+        Masters.Nodes.Add("Location", "Location")
+        Masters.Nodes.Add("Readers", "Readers")
+        Masters.Nodes.Add("LogsStorePath", "LogsStorePath")
+        Masters.Nodes.Add("FTPSettings", "FTPSettings")
+        Masters.Nodes.Add("SMTPSettings", "SMTPSettings")
 
 
         Transaction.Nodes.Add("ReaderSettings", "Reader Settings")
