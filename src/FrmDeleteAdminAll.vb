@@ -58,7 +58,7 @@ Public Class FrmDeleteAdminAll
                 LV.TopItem.Selected = True
             Next
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Title:=Nothing)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -76,12 +76,12 @@ Public Class FrmDeleteAdminAll
 
         ' All confirmations come before the selection check. Any Cancel leaves every device and
         ' the database untouched.
-        If MsgBox("Delete all Admin Users from selected Readers?", MsgBoxStyle.OkCancel, Title:=Nothing) = MsgBoxResult.Cancel Then Exit Sub
+        If MsgBox("Delete all Admin Users from selected Readers?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
 
-        If MsgBox("Sure of Deletion?", MsgBoxStyle.OkCancel, Title:=Nothing) = MsgBoxResult.Cancel Then Exit Sub
+        If MsgBox("Sure of Deletion?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         If ChkDeleteDB.Checked Then
             ' This third prompt appears only when template deletion from the database is ticked.
-            If MsgBox("Delete Templates from Database also Selected.Proceed?", MsgBoxStyle.OkCancel, Title:=Nothing) = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox("Delete Templates from Database also Selected.Proceed?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         End If
         m_once = False
         m_ReaderSel = ""
@@ -93,41 +93,39 @@ Public Class FrmDeleteAdminAll
             End If
         Next
         If m_once = False Then
-            MsgBox("Select atleast one Reader", MsgBoxStyle.Critical, Title:=Nothing)
+            MsgBox("Select atleast one Reader", MsgBoxStyle.Critical)
             Exit Sub
         End If
         ' This turns True once any ticked reader connects, so the success message needs only one
         ' reader to succeed. The failure message appears only when no ticked reader connected.
         g_TaskComplete = False
         Me.Cursor = Cursors.WaitCursor
-        If True Then
-            For i As Integer = 0 To LV.Items.Count - 1
-                If LV.Items.Item(i).Checked = True Then
-                    m_ReaderId = CInt(LV.Items.Item(i).Text)
-                    m_ReaderNo = LV.Items.Item(i).SubItems(1).Text
-                    m_IP = LV.Items.Item(i).SubItems(2).Text
-                    ' A reader that fails to connect is skipped without a message and the loop
-                    ' moves on. ReaderNo must be numeric text or CInt throws.
-                    If ReaderObj.ConnectReader(CInt(m_ReaderNo), m_IP, True) = True Then
-                        ReaderObj.DeleteAdmin_Users(m_ReaderId, CInt(m_ReaderNo), ChkDeleteDB.Checked)
-                        g_TaskComplete = True
-                        ' Each reader is disconnected before the next is connected, so only one
-                        ' device is open at a time.
-                        ReaderObj.DisconnectReader()
-                    End If
+        For i As Integer = 0 To LV.Items.Count - 1
+            If LV.Items.Item(i).Checked = True Then
+                m_ReaderId = CInt(LV.Items.Item(i).Text)
+                m_ReaderNo = LV.Items.Item(i).SubItems(1).Text
+                m_IP = LV.Items.Item(i).SubItems(2).Text
+                ' A reader that fails to connect is skipped without a message and the loop
+                ' moves on. ReaderNo must be numeric text or CInt throws.
+                If ReaderObj.ConnectReader(CInt(m_ReaderNo), m_IP, True) = True Then
+                    ReaderObj.DeleteAdmin_Users(m_ReaderId, CInt(m_ReaderNo), ChkDeleteDB.Checked)
+                    g_TaskComplete = True
+                    ' Each reader is disconnected before the next is connected, so only one
+                    ' device is open at a time.
+                    ReaderObj.DisconnectReader()
                 End If
-            Next
-            Me.Cursor = Cursors.Default
-            MsgBox(IIf(g_TaskComplete = True, "Deleted All Admin Users.", "Unable to Delete All Admin Users."), CType(IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical), MsgBoxStyle), Title:=Nothing)
-        End If
+            End If
+        Next
+        Me.Cursor = Cursors.Default
+        MsgBox(IIf(g_TaskComplete = True, "Deleted All Admin Users.", "Unable to Delete All Admin Users."), IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical))
     End Sub
 
     Private Sub ButDeleteAllUsers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButDeleteAllUsers.Click
-        If MsgBox("Delete all Users from selected Readers?", MsgBoxStyle.OkCancel, Title:=Nothing) = MsgBoxResult.Cancel Then Exit Sub
+        If MsgBox("Delete all Users from selected Readers?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
 
-        If MsgBox("Sure of Deletion?", MsgBoxStyle.OkCancel, Title:=Nothing) = MsgBoxResult.Cancel Then Exit Sub
+        If MsgBox("Sure of Deletion?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         If ChkDeleteDB.Checked Then
-            If MsgBox("Delete Templates from Database also Selected.Proceed?", MsgBoxStyle.OkCancel, Title:=Nothing) = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox("Delete Templates from Database also Selected.Proceed?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         End If
         m_once = False
         m_ReaderSel = ""
@@ -138,27 +136,25 @@ Public Class FrmDeleteAdminAll
             End If
         Next
         If m_once = False Then
-            MsgBox("Select atleast one Reader", MsgBoxStyle.Critical, Title:=Nothing)
+            MsgBox("Select atleast one Reader", MsgBoxStyle.Critical)
             Exit Sub
         End If
         g_TaskComplete = False
         Me.Cursor = Cursors.WaitCursor
-        If True Then
-            For i As Integer = 0 To LV.Items.Count - 1
-                If LV.Items.Item(i).Checked = True Then
-                    m_ReaderId = CInt(LV.Items.Item(i).Text)
-                    m_ReaderNo = LV.Items.Item(i).SubItems(1).Text
-                    m_IP = LV.Items.Item(i).SubItems(2).Text
-                    If ReaderObj.ConnectReader(CInt(m_ReaderNo), m_IP, True) = True Then
-                        ReaderObj.DeleteAll_Users(m_ReaderId, CInt(m_ReaderNo), ChkDeleteDB.Checked)
-                        g_TaskComplete = True
-                        ReaderObj.DisconnectReader()
-                    End If
+        For i As Integer = 0 To LV.Items.Count - 1
+            If LV.Items.Item(i).Checked = True Then
+                m_ReaderId = CInt(LV.Items.Item(i).Text)
+                m_ReaderNo = LV.Items.Item(i).SubItems(1).Text
+                m_IP = LV.Items.Item(i).SubItems(2).Text
+                If ReaderObj.ConnectReader(CInt(m_ReaderNo), m_IP, True) = True Then
+                    ReaderObj.DeleteAll_Users(m_ReaderId, CInt(m_ReaderNo), ChkDeleteDB.Checked)
+                    g_TaskComplete = True
+                    ReaderObj.DisconnectReader()
                 End If
-            Next
-            Me.Cursor = Cursors.Default
-            MsgBox(IIf(g_TaskComplete = True, "Deleted All Users.", "Unable to Delete All Users."), CType(IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical), MsgBoxStyle), Title:=Nothing)
-        End If
+            End If
+        Next
+        Me.Cursor = Cursors.Default
+        MsgBox(IIf(g_TaskComplete = True, "Deleted All Users.", "Unable to Delete All Users."), IIf(g_TaskComplete = True, MsgBoxStyle.Information, MsgBoxStyle.Critical))
 
     End Sub
 
